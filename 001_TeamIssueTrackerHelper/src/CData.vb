@@ -140,7 +140,7 @@ ErrorHandler:
                         Case "SenderContactNumber"
                             If Not strCallerContactNumber = "" Then
                                 ' Add raises an error if the key is already in dicList. Only
-                                ' SenderName and SenderEmail below remove the old entry first.
+                                ' SenderName and SenderEmailAddress below remove the old entry first.
                                 dicList.Add(mapFieldToAdd.OutlookField, _
                                     strCallerContactNumber)
                             Else
@@ -236,7 +236,7 @@ ErrorHandler:
                                 End If
                             End If
 
-                        Case "SenderEmail"
+                        Case "SenderEmailAddress"
 
                             If Not strCallerEmail = "" Then
 
@@ -413,7 +413,7 @@ ErrorHandler:
         strReplacedContent = Replace(strReplacedContent, "TIT_DUE_DATE", Me.GetValidValue("DueDate"))
         strReplacedContent = Replace(strReplacedContent, "TIT_RESOLVED", Me.GetValidValue("Resolved"))
         strReplacedContent = Replace(strReplacedContent, "TIT_RESOLVED_DATE", Me.GetValidValue("ResolvedDate"))
-        strReplacedContent = Replace(strReplacedContent, "TIT_GENERATED_DATE", Me.GetValidValue("ReceivedDate"))
+        strReplacedContent = Replace(strReplacedContent, "TIT_GENERATED_DATE", Me.GetValidValue("ReceivedTime"))
 
         ReplacePlaceHolderVariables = strReplacedContent
 

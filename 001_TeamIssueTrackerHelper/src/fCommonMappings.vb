@@ -685,8 +685,6 @@ L0:
     ''' </summary>
     Private Sub AddUpdateChoiceItems()
 
-        Dim objSenderDataType As cSharePointFieldTypes
-        Dim objChoiceList As cOutlookChoiceFields
         Dim lngRowCnt As Long
         Dim objOutlookFieldsName As Object
         Dim objSharePointField As Object

@@ -153,7 +153,7 @@ L0:
     ''' element, and Nothing raises an error that goes to the handler. Choice values are written
     ''' unencoded, and any * in names or values becomes a double quote.
     ''' </summary>
-    Public Function ChoicesValuesSP(ByVal strName As String, ByVal strDisplayName As String, ByVal VarList) As String
+    Public Function ChoicesValuesSP(ByVal strName As String, ByVal strDisplayName As String, ByVal VarList As Object) As String
 
 10:     Dim strString As String
 20:     Dim tString As String
@@ -1301,7 +1301,7 @@ L0:
     ''' ignored. Returns False when the new connection fails.
     ''' </summary>
     Public Function populateFieldsToChoiceFieldSP(ByVal tCaseListSiteURL As String, ByVal tCaseListName As String, ByVal tCaseListGUID As String, _
-                                                  ByVal strChoiceSPField As String, ByVal strChoiceDisplayName As String, ByVal VarList) As Boolean
+                                                  ByVal strChoiceSPField As String, ByVal strChoiceDisplayName As String, ByVal VarList As Object) As Boolean
 
 10:     On Error GoTo L0
 
@@ -1343,7 +1343,7 @@ L0:
     ''' False when it is Nothing.
     ''' </summary>
     Public Function populateFieldsToChoiceFieldSP(ByVal objSharePoint As cSharePointConnection, _
-                                                  ByVal strChoiceSPField As String, ByVal strChoiceDisplayName As String, ByVal VarList) As Boolean
+                                                  ByVal strChoiceSPField As String, ByVal strChoiceDisplayName As String, ByVal VarList As Object) As Boolean
 
 10:     On Error GoTo L0
 

@@ -131,6 +131,14 @@ Public Module mVariables
         AutomationSaved = 1
     End Enum
 
+    ''' <summary>
+    ''' con_INSERTORUPDATE is the list type with which cTeamSettings.SaveGlobalSettings saves the
+    ''' templates (strTPS6).
+    ''' </summary>
+    Public Enum DBAction
+        con_INSERTORUPDATE = 4
+    End Enum
+
 #Region "Flag for skipping batch processing counter"
     Public blnSkipBatchProcessing As Boolean = False
 #End Region

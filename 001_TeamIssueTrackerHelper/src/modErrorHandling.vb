@@ -1,6 +1,6 @@
 Imports Microsoft.Office.Interop
 
-Module modErrorHandling
+Public Module modErrorHandling
     Public strErrorMessage As String
     ''' <summary>
     ''' One form instance serves every call; each report overwrites its text before it is shown

@@ -108,10 +108,10 @@ PROC_ERR:
         ' Mode 0 pushes the choices to SharePoint without asking and mode 1 asks first. Any other
         ' value never pushes.
         If objTeamSettings.intProblemDropDownAutoUpdateChoiceFields = 0 Then
-            objTeamSettings.UpdateChoiceListsToSharePoint(cTeamSettings.CHOICE_UPDATE.eStatus)
+            objTeamSettings.UpdateChoiceListsToSharePoint(cTeamSettings.CHOICE_UPDATE.ProblemStatus)
         ElseIf objTeamSettings.intProblemDropDownAutoUpdateChoiceFields = 1 Then
             If vb.MsgBox("Do you want to update the status drop down list in all the mapped SharePoint Lists?", vbYesNo + vbQuestion, "Team Issue Tracker Admin Process") = vbYes Then
-                Call objTeamSettings.UpdateChoiceListsToSharePoint(cTeamSettings.CHOICE_UPDATE.eStatus)
+                Call objTeamSettings.UpdateChoiceListsToSharePoint(cTeamSettings.CHOICE_UPDATE.ProblemStatus)
             End If
         End If
 PROC_EXIT:
