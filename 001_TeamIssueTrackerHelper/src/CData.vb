@@ -411,8 +411,8 @@ ErrorHandler:
         strReplacedContent = Replace(strReplacedContent, "TIT_PROBLEM_TYPE", Me.GetValidValue("ProblemType"))
         strReplacedContent = Replace(strReplacedContent, "TIT_PROBLEM_STATUS", Me.GetValidValue("ProblemStatus"))
         strReplacedContent = Replace(strReplacedContent, "TIT_DUE_DATE", Me.GetValidValue("DueDate"))
-        strReplacedContent = Replace(strReplacedContent, "TIT_RESOLVED", Me.GetValidValue("Resolved"))
         strReplacedContent = Replace(strReplacedContent, "TIT_RESOLVED_DATE", Me.GetValidValue("ResolvedDate"))
+        strReplacedContent = Replace(strReplacedContent, "TIT_RESOLVED", Me.GetValidValue("Resolved"))
         strReplacedContent = Replace(strReplacedContent, "TIT_GENERATED_DATE", Me.GetValidValue("ReceivedTime"))
 
         ReplacePlaceHolderVariables = strReplacedContent

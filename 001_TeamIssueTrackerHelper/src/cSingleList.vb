@@ -20,7 +20,7 @@ Public Class cSingleList
         dicList = New Dictionary(Of String, String)
         For Each varItem In Split(StringToParse, ROW_SEPARATOR)
             strValue = DecodeValue(Replace(CStr(varItem), "_PIPE_", "|"))
-            If strValue <> "" And Not dicList.ContainsKey(strValue) Then
+            If strValue <> "" AndAlso Not dicList.ContainsKey(strValue) Then
                 dicList.Add(strValue, strValue)
             End If
         Next
@@ -89,7 +89,7 @@ L0:
             varItem = Nothing
             fps.GetText(1, intRowIndex, varItem)
             strValue = CStr(mCommonCodes.fncNZ(varItem, VariantType.String))
-            If strValue <> "" And Not dicList.ContainsKey(strValue) Then
+            If strValue <> "" AndAlso Not dicList.ContainsKey(strValue) Then
                 dicList.Add(strValue, strValue)
             End If
         Next

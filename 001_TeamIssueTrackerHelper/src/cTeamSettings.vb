@@ -450,6 +450,7 @@ ErrorHandler:
                 arrValues = Nothing
             End If
             If strFieldName <> "" And (arrValues Is Nothing) = False Then
+                objSharePoint = Nothing
                 populateFieldsToChoiceFieldSP(objItem.ListSiteURL, objItem.ListName, objItem.ListGUID, strFieldName, "", arrValues)
             End If
         Next

@@ -90,7 +90,7 @@ L0:
 		Dim strSite As String
 		strSite = AddHTTPToSite(strRawSite)
 		
-		lPosition = InStr(7,strSite, "/")
+		lPosition = InStr(9, strSite, "/") - 7
 		If lPosition > 0 Then
 			strSite = Left(strSite, 7 + lPosition)
 		End If
@@ -1015,7 +1015,7 @@ L0:
 		strTemp = ""
 		
 		If strID <> "" Then
-			strTemp = "SharePoint URL #" & strID
+			strTemp = "SharePoint Ticket: #" & strID
 		End If
 		
 		GetEmbeddedURL_ID = strTemp

@@ -6,14 +6,14 @@ Imports Microsoft.Win32
 Public Module mRegistry
 
     ''' <summary>
-    ''' Creates the subkey when missing and writes the value as a string.
+    ''' Creates the subkey when missing and writes the value as a string (Nothing as "").
     ''' </summary>
     Public Sub WriteToRegistry(ByVal enHive As RegistryHive, ByVal strSubKey As String, ByVal strValueName As String, ByVal strValue As String)
 10:     On Error GoTo L0
         Dim objKey As RegistryKey
 
 20:     objKey = RegistryKey.OpenBaseKey(enHive, RegistryView.Default).CreateSubKey(strSubKey)
-30:     objKey.SetValue(strValueName, strValue)
+30:     objKey.SetValue(strValueName, strValue & "")
 40:     objKey.Close()
         Exit Sub
 L0:

@@ -10,9 +10,22 @@ Module modInformer
 
         If strLogFile = "" Then strLogFile = Path.Combine(Path.GetDirectoryName(Replace(Reflection.Assembly.GetEntryAssembly().Location, "\", Path.DirectorySeparatorChar)), "TeamIssueTrackerInformer.log")
 
-        For Each strCode As String In aryArgs
-            File.AppendAllText(strLogFile, Now.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & strCode & Environment.NewLine)
-        Next
+        ' Several informers start at once when saves follow each other, so each appends under a lock on the log
+        Using objLog As New FileStream(strLogFile, FileMode.OpenOrCreate, FileAccess.Write, FileShare.ReadWrite)
+            Do
+                Try
+                    objLog.Lock(0, 1)
+                    Exit Do
+                Catch ex As IOException
+                    Threading.Thread.Sleep(20)
+                End Try
+            Loop
+            objLog.Seek(0, SeekOrigin.End)
+            For Each strCode As String In aryArgs
+                Dim bytLine() As Byte = Text.Encoding.UTF8.GetBytes(Now.ToString("yyyy-MM-dd HH:mm:ss") & vbTab & strCode & Environment.NewLine)
+                objLog.Write(bytLine, 0, bytLine.Length)
+            Next
+        End Using
     End Sub
 
 End Module
