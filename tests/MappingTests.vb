@@ -19,7 +19,7 @@ Public Class MappingTests
     ' case, and otherwise saves the mapping under the columns' internal names.
     <Fact>
     Public Sub MappingDialogRulesOnLoadedList()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             Dim strSite As String = "/sites/map-dialog"
             subUseSettingsSite(objFixture.strBaseURL, strSite)
             fncNewTicketList(objFixture.strBaseURL, strSite, "Issues", "IS")
@@ -72,7 +72,7 @@ Public Class MappingTests
     ' its mapped column and into the notification text.
     <Fact>
     Public Sub NewIssueFormCarriesCallerAddress()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/map-newissue")
             fncNewTicketList(objFixture.strBaseURL, "/sites/map-newissue", "Issues", "NI")
             strCallerName = "Carl Caller"

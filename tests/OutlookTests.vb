@@ -25,7 +25,7 @@ Public Class OutlookTests
     ' moved again from there.
     <Fact>
     Public Sub SaveResponseFlagTagsAndFilesMail()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subSelectList("Tickets", "HD")
             objClientSettings.intEmbedSharePointURLToOutlook = 1
             objClientSettings.intMoveProcessedEmailsTo = 1
@@ -55,7 +55,7 @@ Public Class OutlookTests
     ' follows; untagged, the link is gone and the text stays.
     <Fact>
     Public Sub LinkReplacedRelinkedAndRemoved()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subSelectList("Tickets", "HD")
             objClientSettings.intEmbedSharePointURLToOutlook = 1
             Dim ouiMail = fncOutlookMail("Toner empty", "<html><body><p>No toner.</p></body></html>")
@@ -78,7 +78,7 @@ Public Class OutlookTests
     ' Regular files follow the attachments setting, files with a content ID the images setting.
     <Fact>
     Public Sub CopyAttachmentsByRetainSettingsAndContentID()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subSelectList("Tickets", "HD")
             Dim ouiMail = fncOutlookMail("Scan", "<html><body><img src='cid:logo@1'></body></html>", "report.pdf", "logo.png")
             ouiMail.Attachments(2).ContentID = "logo@1"
@@ -98,7 +98,7 @@ Public Class OutlookTests
     ' The caller, the users to notify and the technician each get their template filled in.
     <Fact>
     Public Sub NotificationSentFilledToItsRecipient()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subSelectList("Tickets", "HD")
             subGetRootCurrent(Outlook.OlDefaultFolders.olFolderInbox)
             objClientSettings.strNotifyTheseUsersOnNewTicket = "ann@example.com"

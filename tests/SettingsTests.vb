@@ -17,7 +17,7 @@ Public Class SettingsTests
     ' by a fresh cTeamSettings.
     <Fact>
     Public Sub SettingsListSetUpThenOptionsAndProblemListReadBack()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/settings-read")
             Assert.Equal(-1, objClientSettings.intRetainAttachmentsInSharePoint)
             objTeamSettings.intAllowUntag = 0
@@ -40,7 +40,7 @@ Public Class SettingsTests
     ' text, are saved through SaveGlobalSettings and read back from the list and from the registry.
     <Fact>
     Public Sub CustomListAndStatusesSavedAndReadBack()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/settings-lists")
             objTeamSettings.dicProblemStatuses.FromString("Open")
             objTeamSettings.dicProblemStatuses.dicList.Add("Waiting: caller", "Waiting: caller")
@@ -67,7 +67,7 @@ Public Class SettingsTests
     ' blanked one.
     <Fact>
     Public Sub DefaultTemplatesLoadAndEditedOnesAreKept()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/settings-templates")
             Dim strDefaultUsers As String = objTeamSettings.MessageTemplates.GetValue(NOTIFY_USERS_ON_NEW_TICKET)
             Assert.Equal(8, objTeamSettings.MessageTemplates.dicList.Count)
@@ -98,7 +98,7 @@ Public Class SettingsTests
         ReadCredential("http://helpdesk.example/sites/hr/Lists/Tickets")
         Assert.Equal("EXAMPLE\ann", mSharePoint.UserName)
         Assert.Equal("Pa55:word", mSharePoint.Password)
-        Assert.DoesNotContain("Pa55:word", fncRegistryText(Registry.CurrentUser.OpenSubKey("Software\PeldeNor\TIT")))
+        Assert.DoesNotContain("Pa55:word", fncRegistryText(Registry.CurrentUser.OpenSubKey("Software")))
 
         ReadCredential("http://helpdesk.other/sites/it/")
         Assert.Equal("", mSharePoint.UserName)

@@ -21,7 +21,7 @@ Public Class SharePointTests
     ' updated and read back, the ticket is read, and it is deleted; deleting it again succeeds.
     <Fact>
     Public Sub TicketCreatedWithAttachmentUpdatedReadAndDeleted()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/sp-ticket")
             fncNewTicketList(objFixture.strBaseURL, "/sites/sp-ticket", "Issues")
             Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "t1-printer.log")
@@ -56,7 +56,7 @@ Public Class SharePointTests
     ' values of the user's own when the team allows them.
     <Fact>
     Public Sub ChoiceValuesPushedReachEachListsField()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/sp-choices")
             fncNewTicketList(objFixture.strBaseURL, "/sites/sp-choices", "Issues", "IS")
             fncNewTicketList(objFixture.strBaseURL, "/sites/sp-choices", "Requests", "RQ")
@@ -81,7 +81,7 @@ Public Class SharePointTests
     ' ticket read its result as not found.
     <Fact>
     Public Sub UpdateFallsBackToNewAndMissingTicketResults()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/sp-missing")
             fncNewTicketList(objFixture.strBaseURL, "/sites/sp-missing", "Issues")
             Dim dicFields As New Dictionary(Of String, cNameValuePair)

@@ -84,15 +84,14 @@ Public Module TestTeam
     End Function
 
     ''' <summary>
-    ''' The items of the selected ticket list that the CAML Where selects ("" for all), as rows
-    ''' of ows_ attributes.
+    ''' The items of the selected ticket list, as rows of ows_ attributes.
     ''' </summary>
-    Public Function fncTicketRows(Optional strWhere As String = "") As List(Of XmlNode)
+    Public Function fncTicketRows() As List(Of XmlNode)
         Dim objSP As New cSharePointConnection
         Dim lstRows As New List(Of XmlNode)
         AssignSharePointPathAndName(objSP)
         objSP.ConnectLists(False)
-        For Each objRow As XmlNode In objSP.GetListItems("", strWhere).ChildNodes(1).ChildNodes
+        For Each objRow As XmlNode In objSP.GetListItems("", "").ChildNodes(1).ChildNodes
             If TypeOf objRow Is XmlElement Then lstRows.Add(objRow)
         Next
         Return lstRows
@@ -101,9 +100,6 @@ Public Module TestTeam
 #End Region
 
 #Region "Outlook"
-    ' For the Outlook tests' owner: helpers that make Outlook items (e.g. fncOutlookMail) go here.
-
-    ' Added for the Outlook, ticket and threading tests.
     ''' <summary>
     ''' A mail received in the Inbox of this process's Outlook stand-in, from Carol Caller
     ''' (carol@example.com), with the HTML body and one file attached for each name given (its

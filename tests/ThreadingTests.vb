@@ -9,7 +9,7 @@ Public Class ThreadingTests
     ' text; a reply whose divs are no separator is kept whole.
     <Fact>
     Public Sub ExtractDataFromHTMLKeepsOnlyTheNewText()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             Dim strNew As String = ExtractDataFromHTML("<html><head><style>p {margin:0}</style></head><body lang=EN-US><div class=WordSection1>" &
                 "<p class=MsoNormal>Fixed after the restart.</p>" &
                 "<div><div style='border:none;border-top:solid #B5C4DF 1.0pt;padding:3.0pt 0in 0in 0in'>" &

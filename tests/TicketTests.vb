@@ -46,7 +46,7 @@ Public Class TicketTests
     ' attachment; the mail carries the ticket and its prefix.
     <Fact>
     Public Sub NewTicketFromMailHasMappedFieldsAndAttachment()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             Dim ouiMail = fncOutlookMail("Printer jams", "<html><body><p>It jams.</p></body></html>", "log.txt")
             Dim strID As String = fncNewTicket("/sites/ticket-new", ouiMail)
 
@@ -68,7 +68,7 @@ Public Class TicketTests
     ' new attachment listed; the quoted mail is left out.
     <Fact>
     Public Sub ReplyThreadedIntoTicketGoesOnTop()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             Dim strID As String = fncNewTicket("/sites/ticket-reply", fncOutlookMail("Printer jams", "<html><body><p>It jams.</p></body></html>"))
             Dim ouiReply = fncOutlookMail("RE: Printer jams", "<html><body><p>Fixed now.</p>" &
                 "<div style='border:none;border-top:solid #B5C4DF 1.0pt;padding:3.0pt 0in 0in 0in'><p>From: Help Desk</p></div>" &
@@ -88,7 +88,7 @@ Public Class TicketTests
     ' ID; Confirm with no row chosen shows the error report and keeps the dialog open.
     <Fact>
     Public Sub AddToTicketDialogReturnsChosenTicket()
-        Using w As New DialogWatcher
+        Using w As New DialogAnswerer
             Dim strID As String = fncNewTicket("/sites/ticket-dialog", fncOutlookMail("Printer jams", "<html><body><p>It jams.</p></body></html>"))
             objSelectedConfigureList = Nothing
             Using fAddToTicket As New frmAddToTicket

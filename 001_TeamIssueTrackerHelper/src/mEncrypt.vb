@@ -9,7 +9,7 @@ Imports System.Text
 Public Module mEncrypt
 
     Private Const ENCRYPT_PASSPHRASE As String = "TeamIssueTrackerHelper"
-    Private Const ENCRYPT_SALT As String = "PeldeNor\TIT"
+    Private Const ENCRYPT_SALT As String = "TIT.Credentials"
 
     Private Function fncCreateAes() As Aes
         Dim objAes As Aes = Aes.Create()

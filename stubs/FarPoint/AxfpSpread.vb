@@ -222,11 +222,7 @@ Namespace AxFPUSpreadADO
             End Get
         End Property
 
-        Public Property Lock() As Boolean
-            Get
-                Dim objCell As DataGridViewCell = CellAt(Col, Row)
-                Return objCell IsNot Nothing AndAlso objCell.ReadOnly
-            End Get
+        Public WriteOnly Property Lock() As Boolean
             Set(ByVal value As Boolean)
                 For Each objCell As DataGridViewCell In TargetCells()
                     objCell.ReadOnly = value
@@ -234,12 +230,7 @@ Namespace AxFPUSpreadADO
             End Set
         End Property
 
-        Public Shadows Property BackColor() As Color
-            Get
-                Dim objCell As DataGridViewCell = CellAt(Col, Row)
-                If objCell Is Nothing Then Return grd.DefaultCellStyle.BackColor
-                Return objCell.InheritedStyle.BackColor
-            End Get
+        Public Shadows WriteOnly Property BackColor() As Color
             Set(ByVal value As Color)
                 For Each objCell As DataGridViewCell In TargetCells()
                     objCell.Style.BackColor = value
@@ -273,18 +264,7 @@ Namespace AxFPUSpreadADO
             End Set
         End Property
 
-        Public Property TypeHAlign() As TypeHAlignConstants
-            Get
-                Dim objCell As DataGridViewCell = CellAt(Col, Row)
-                If objCell Is Nothing Then Return TypeHAlignConstants.TypeHAlignLeft
-                Select Case objCell.InheritedStyle.Alignment
-                    Case DataGridViewContentAlignment.MiddleCenter
-                        Return TypeHAlignConstants.TypeHAlignCenter
-                    Case DataGridViewContentAlignment.MiddleRight
-                        Return TypeHAlignConstants.TypeHAlignRight
-                End Select
-                Return TypeHAlignConstants.TypeHAlignLeft
-            End Get
+        Public WriteOnly Property TypeHAlign() As TypeHAlignConstants
             Set(ByVal value As TypeHAlignConstants)
                 Dim intAlign As DataGridViewContentAlignment = DataGridViewContentAlignment.MiddleLeft
                 If value = TypeHAlignConstants.TypeHAlignCenter Then intAlign = DataGridViewContentAlignment.MiddleCenter
@@ -298,11 +278,7 @@ Namespace AxFPUSpreadADO
             End Set
         End Property
 
-        Public Property CellType() As CellTypeConstants
-            Get
-                If TypeOf CellAt(Col, Row) Is DataGridViewComboBoxCell Then Return CellTypeConstants.CellTypeComboBox
-                Return CellTypeConstants.CellTypeEdit
-            End Get
+        Public WriteOnly Property CellType() As CellTypeConstants
             Set(ByVal value As CellTypeConstants)
                 Dim blnCombo As Boolean = (value = CellTypeConstants.CellTypeComboBox)
                 For Each objCell As DataGridViewCell In TargetCells()
@@ -315,12 +291,7 @@ Namespace AxFPUSpreadADO
         End Property
 
         ' The items of a combo cell, separated by tabs. Setting a list makes the cells combo cells.
-        Public Property TypeComboBoxList() As String
-            Get
-                Dim objCell As DataGridViewComboBoxCell = TryCast(CellAt(Col, Row), DataGridViewComboBoxCell)
-                If objCell Is Nothing Then Return ""
-                Return Join(objCell.Items.Cast(Of Object).Select(Function(objItem) CStr(objItem)).ToArray(), vbTab)
-            End Get
+        Public WriteOnly Property TypeComboBoxList() As String
             Set(ByVal value As String)
                 Dim strItems As String() = New String() {}
                 If value <> "" Then strItems = Split(value, vbTab)
@@ -367,12 +338,8 @@ Namespace AxFPUSpreadADO
             End Set
         End Property
 
-        ' In pixels when read; see set_ColWidth for the units it is set in.
-        Public Shadows Property ColWidth(ByVal col As Integer) As Double
-            Get
-                If col < 1 Or col > grd.ColumnCount Then Return 0
-                Return grd.Columns(col - 1).Width
-            End Get
+        ' See set_ColWidth for the units it is set in.
+        Public Shadows WriteOnly Property ColWidth(ByVal col As Integer) As Double
             Set(ByVal value As Double)
                 MyBase.set_ColWidth(col, value)
             End Set
@@ -449,7 +416,8 @@ Namespace AxFPUSpreadADO
             FitRows()
         End Sub
 
-        ' Clears the text of the block; unless dataOnly, notes, colours, locks and cell types go too.
+        ' Clears the text of the block; notes, colours, locks and cell types stay, as the forms clear
+        ' with dataOnly True only.
         Public Sub ClearRange(ByVal col As Integer, ByVal row As Integer, ByVal col2 As Integer, ByVal row2 As Integer, ByVal dataOnly As Boolean)
             Dim intC1, intC2, intR1, intR2, intR, intC As Integer
             Span(col, col2, grd.ColumnCount, intC1, intC2)
@@ -457,59 +425,36 @@ Namespace AxFPUSpreadADO
             grd.EndEdit()
             For intR = intR1 To intR2
                 For intC = intC1 To intC2
-                    If dataOnly Then
-                        grd.Rows(intR - 1).Cells(intC - 1).Value = Nothing
-                    Else
-                        ReplaceCell(intR, intC, CType(grd.Columns(intC - 1).CellTemplate.Clone(), DataGridViewCell))
-                    End If
+                    grd.Rows(intR - 1).Cells(intC - 1).Value = Nothing
                 Next
             Next
         End Sub
 
         ''' <summary>
-        ''' Sorts the block by one key: SortByRow reorders its rows by the text in column sortKeys,
-        ''' SortByCol its columns by the text in row sortKeys. sortKeyOrder 1 is ascending, 2
-        ''' descending. Cells move with their notes, colours, locks and types.
+        ''' Sorts the rows of the block by the text in column sortKeys, ascending: the forms sort rows
+        ''' with sortKeyOrder 1 only. Cells move with their notes, colours, locks and types.
         ''' </summary>
         Public Sub Sort(ByVal col As Integer, ByVal row As Integer, ByVal col2 As Integer, ByVal row2 As Integer, ByVal sortBy As SortByConstants, ByVal sortKeys As Object, ByVal sortKeyOrder As Object)
-            Dim intC1, intC2, intR1, intR2, intR, intC, intKey, intLines As Integer
-            Dim blnByRow As Boolean = (sortBy = SortByConstants.SortByRow)
+            Dim intC1, intC2, intR1, intR2, intR, intC, intKey As Integer
             Span(col, col2, grd.ColumnCount, intC1, intC2)
             Span(row, row2, grd.RowCount, intR1, intR2)
             intKey = CInt(sortKeys)
-            If intC1 > intC2 Or intR1 > intR2 Or intKey < 1 Or intKey > IIf(blnByRow, grd.ColumnCount, grd.RowCount) Then Exit Sub
+            If intC1 > intC2 Or intR1 > intR2 Or intKey < 1 Or intKey > grd.ColumnCount Then Exit Sub
             grd.EndEdit()
 
             Dim objCopies(intR2 - intR1, intC2 - intC1) As CellCopy
+            Dim strKeys(intR2 - intR1) As String
             For intR = intR1 To intR2
+                strKeys(intR - intR1) = CStr(grd.Rows(intR - 1).Cells(intKey - 1).Value)
                 For intC = intC1 To intC2
                     objCopies(intR - intR1, intC - intC1) = TakeCopy(grd.Rows(intR - 1).Cells(intC - 1))
                 Next
             Next
-
-            intLines = IIf(blnByRow, intR2 - intR1 + 1, intC2 - intC1 + 1)
-            Dim strKeys(intLines - 1) As String
-            For intR = 0 To intLines - 1
-                If blnByRow Then
-                    strKeys(intR) = CStr(grd.Rows(intR1 + intR - 1).Cells(intKey - 1).Value)
-                Else
-                    strKeys(intR) = CStr(grd.Rows(intKey - 1).Cells(intC1 + intR - 1).Value)
-                End If
-            Next
-            Dim intOrder As Integer()
-            If CInt(sortKeyOrder) = 2 Then
-                intOrder = Enumerable.Range(0, intLines).OrderByDescending(Function(intI) strKeys(intI), StringComparer.CurrentCultureIgnoreCase).ToArray()
-            Else
-                intOrder = Enumerable.Range(0, intLines).OrderBy(Function(intI) strKeys(intI), StringComparer.CurrentCultureIgnoreCase).ToArray()
-            End If
+            Dim intOrder As Integer() = Enumerable.Range(0, intR2 - intR1 + 1).OrderBy(Function(intI) strKeys(intI), StringComparer.CurrentCultureIgnoreCase).ToArray()
 
             For intR = intR1 To intR2
                 For intC = intC1 To intC2
-                    If blnByRow Then
-                        PutCopy(intR, intC, objCopies(intOrder(intR - intR1), intC - intC1))
-                    Else
-                        PutCopy(intR, intC, objCopies(intR - intR1, intOrder(intC - intC1)))
-                    End If
+                    PutCopy(intR, intC, objCopies(intOrder(intR - intR1), intC - intC1))
                 Next
             Next
         End Sub

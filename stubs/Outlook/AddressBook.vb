@@ -42,19 +42,6 @@ Namespace Microsoft.Office.Interop.Outlook
 
         Friend colRecipients As New List(Of Recipient)
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return colRecipients.Count
-            End Get
-        End Property
-
-        ''' <summary>By position from 1.</summary>
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Recipient
-            Get
-                Return colRecipients(CInt(Index) - 1)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return colRecipients.GetEnumerator()
         End Function

@@ -76,12 +76,6 @@ Namespace Microsoft.Office.Interop.Outlook
             objParent = objOwner
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return colFolders.Count
-            End Get
-        End Property
-
         ''' <summary>By position from 1, or by name in any case.</summary>
         Default Public ReadOnly Property Item(ByVal Index As Object) As MAPIFolder
             Get

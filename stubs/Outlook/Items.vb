@@ -190,7 +190,6 @@ Namespace Microsoft.Office.Interop.Outlook
         ''' <summary>Attaches a copy of the file at Source.</summary>
         Public Function Add(ByVal Source As Object, Optional ByVal Type As Object = Nothing, Optional ByVal Position As Object = Nothing, Optional ByVal DisplayName As Object = Nothing) As Attachment
             Dim objAttachment As New Attachment(Me, CStr(Source))
-            If DisplayName IsNot Nothing Then objAttachment.DisplayName = CStr(DisplayName)
             colAttachments.Add(objAttachment)
             Return objAttachment
         End Function
@@ -207,9 +206,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Private bytContent As Byte()
 
         Public ReadOnly Property FileName As String
-        Public Property DisplayName As String
-        ''' <summary>The file it was attached from.</summary>
-        Public ReadOnly Property PathName As String
         ''' <summary>
         ''' Not an Outlook member: the content ID (PR_ATTACH_CONTENT_ID) by which the HTML body shows
         ''' the attachment as "cid:" image; Outlook sets it through the property accessor.
@@ -219,9 +215,7 @@ Namespace Microsoft.Office.Interop.Outlook
         Friend Sub New(ByVal colOwner As Attachments, ByVal strPath As String)
             colParent = colOwner
             bytContent = File.ReadAllBytes(strPath)
-            PathName = strPath
             FileName = Path.GetFileName(strPath)
-            DisplayName = FileName
         End Sub
 
         Public Sub SaveAsFile(ByVal Path As String)
@@ -238,12 +232,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Implements IEnumerable
 
         Friend colProperties As New List(Of UserProperty)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return colProperties.Count
-            End Get
-        End Property
 
         ''' <summary>By position from 1, or by name (Nothing when there is none).</summary>
         Default Public ReadOnly Property Item(ByVal Index As Object) As UserProperty

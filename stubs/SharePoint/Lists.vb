@@ -41,19 +41,14 @@ Module mLists
 
             Case "UpdateListItems"
                 Dim objList As cStandInList = fncFindList(colLists, strListName)
-                Dim objBatch As XmlElement = fncParamXml(objOp, "updates")
-                For Each objMethod As XmlElement In fncElements(objBatch)
-                    Dim blnFailed As Boolean = False
+                For Each objMethod As XmlElement In fncElements(fncParamXml(objOp, "updates"))
                     strResult = strResult & "<Result ID=""" & fncXml(objMethod.GetAttribute("ID") & "," & objMethod.GetAttribute("Cmd")) & """>"
                     Try
                         strResult = strResult & objList.fncRunMethod(objMethod)
                     Catch ex As cFault
                         strResult = strResult & fncErrorXml(ex)
-                        blnFailed = True
                     End Try
                     strResult = strResult & "</Result>"
-                    ' OnError="Return" (the default) stops the batch at the first failure
-                    If blnFailed And objBatch.GetAttribute("OnError") <> "Continue" Then Exit For
                 Next
                 Return "<Results>" & strResult & "</Results>"
 
@@ -328,13 +323,12 @@ Public Class cStandInList
     End Function
 
     ''' <summary>
-    ''' The items that the Where of the query selects (all without one), in ID order, at most rowLimit when it is given.
+    ''' The items that the Where of the query selects (all without one), in ID order.
     ''' Whitespace text surrounds the rs:data element and each row, as SharePoint sends it.
     ''' </summary>
     Public Function fncGetListItems(ByVal objOp As XmlElement) As String
-        Dim objWhere As XmlElement = fncChild(fncParamXml(objOp, "query"), "Where")
+        Dim colWhere As List(Of XmlElement) = fncElements(fncChild(fncParamXml(objOp, "query"), "Where"))
         Dim colView As New List(Of String)
-        Dim intLimit As Integer = CInt(Val(fncParam(objOp, "rowLimit")))
         Dim intCount As Integer = 0
         Dim strRows As String = ""
 
@@ -343,8 +337,7 @@ Public Class cStandInList
         Next
 
         For Each objItem As cStandInItem In colItems.Values
-            If intLimit > 0 And intCount >= intLimit Then Exit For
-            If fncMatch(objItem, fncElements(objWhere)) Then
+            If colWhere.Count = 0 OrElse fncMatch(objItem, colWhere(0)) Then
                 strRows = strRows & vbLf & "   " & fncRowXml(objItem, colView)
                 intCount = intCount + 1
             End If
@@ -355,48 +348,17 @@ Public Class cStandInList
     End Function
 
     ''' <summary>
-    ''' Whether an item meets the first CAML condition of colConditions (True when there is none):
-    ''' And, Or, Eq, Neq, Contains, IsNull, IsNotNull on a FieldRef. Counter, Number, Integer and Currency
-    ''' values compare as numbers, DateTime as dates, the rest as text without regard to case.
+    ''' Whether an item meets the CAML condition that the code sends, an Eq on a FieldRef: Counter
+    ''' values compare as numbers, the rest as text without regard to case.
     ''' </summary>
-    Private Function fncMatch(ByVal objItem As cStandInItem, ByVal colConditions As List(Of XmlElement)) As Boolean
-        If colConditions.Count = 0 Then Return True
-        Dim objCondition As XmlElement = colConditions(0)
-        Dim colParts As List(Of XmlElement) = fncElements(objCondition)
-
-        Select Case objCondition.LocalName
-            Case "And"
-                Return fncMatch(objItem, colParts.GetRange(0, 1)) AndAlso fncMatch(objItem, colParts.GetRange(1, 1))
-            Case "Or"
-                Return fncMatch(objItem, colParts.GetRange(0, 1)) OrElse fncMatch(objItem, colParts.GetRange(1, 1))
-            Case "Eq", "Neq", "Contains", "IsNull", "IsNotNull"
-                Dim objField As XmlElement = fncField(fncChild(objCondition, "FieldRef").GetAttribute("Name"))
-                If objField Is Nothing Then Throw New cFault("One or more field types are not installed properly. Go to the list settings page to delete these fields.", ERR_NO_FIELD)
-                Dim strHave As String = fncValue(objItem, objField.GetAttribute("Name"))
-                Select Case objCondition.LocalName
-                    Case "IsNull" : Return strHave = ""
-                    Case "IsNotNull" : Return strHave <> ""
-                End Select
-                Dim objValue As XmlElement = fncChild(objCondition, "Value")
-                If objCondition.LocalName = "Contains" Then Return strHave.IndexOf(objValue.InnerText, StringComparison.OrdinalIgnoreCase) >= 0
-                Return (fncCompare(strHave, objValue.InnerText, objValue.GetAttribute("Type")) = 0) = (objCondition.LocalName = "Eq")
-        End Select
-
-        Throw New cFault("Cannot complete this action. The query element " & objCondition.LocalName & " is not supported.", "0x80004005")
-    End Function
-
-    Private Function fncCompare(ByVal strHave As String, ByVal strWant As String, ByVal strType As String) As Integer
-        Dim dblHave, dblWant As Double
-        Dim dtHave, dtWant As Date
-
-        Select Case strType
-            Case "Counter", "Number", "Integer", "Currency"
-                If Double.TryParse(strHave, NumberStyles.Float, CultureInfo.InvariantCulture, dblHave) And Double.TryParse(strWant, NumberStyles.Float, CultureInfo.InvariantCulture, dblWant) Then Return dblHave.CompareTo(dblWant)
-            Case "DateTime"
-                If Date.TryParse(strHave, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, dtHave) And Date.TryParse(strWant, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, dtWant) Then Return dtHave.CompareTo(dtWant)
-        End Select
-
-        Return String.Compare(strHave, strWant, StringComparison.OrdinalIgnoreCase)
+    Private Function fncMatch(ByVal objItem As cStandInItem, ByVal objCondition As XmlElement) As Boolean
+        If objCondition.LocalName <> "Eq" Then Throw New cFault("Cannot complete this action. The query element " & objCondition.LocalName & " is not supported.", "0x80004005")
+        Dim objField As XmlElement = fncField(fncChild(objCondition, "FieldRef").GetAttribute("Name"))
+        If objField Is Nothing Then Throw New cFault("One or more field types are not installed properly. Go to the list settings page to delete these fields.", ERR_NO_FIELD)
+        Dim strHave As String = fncValue(objItem, objField.GetAttribute("Name"))
+        Dim objValue As XmlElement = fncChild(objCondition, "Value")
+        If objValue.GetAttribute("Type") = "Counter" Then Return Val(strHave) = Val(objValue.InnerText)
+        Return String.Equals(strHave, objValue.InnerText, StringComparison.OrdinalIgnoreCase)
     End Function
 
 #End Region
