@@ -59,6 +59,28 @@ L0:
     End Sub
 
     ''' <summary>
+    ''' A connection to the site in txtSiteURL once the site answers; Nothing, with the reason shown,
+    ''' when no URL is given or the site does not answer.
+    ''' </summary>
+    Private Function fncConnectedSite() As cSharePointConnection
+        Dim objSP As New cSharePointConnection
+
+        objSP.ServerPath = fncClearEndSlash(Trim(txtSiteURL.Text))
+        If objSP.ServerPath = "" Then
+            lblWarning.Text = "Please specify the URL of a SharePoint site."
+            Return Nothing
+        End If
+
+        lblWarning.Text = "Please wait... connecting to site!"
+        lblWarning.Refresh()
+        If objSP.ConnectWebs(False) = False Then
+            lblWarning.Text = "Could not connect to the SharePoint site '" & objSP.ServerPath & "'. Check the URL and try again."
+            Return Nothing
+        End If
+        Return objSP
+    End Function
+
+    ''' <summary>
     ''' Connects to the site in txtSiteURL and shows its visible lists, each row's Tag holding the
     ''' list's GUID.
     ''' </summary>
@@ -73,18 +95,13 @@ L0:
         lvLists.Items.Clear()
         strListsSiteURL = ""
 
-        objSP = New cSharePointConnection
-        objSP.ServerPath = fncClearEndSlash(Trim(txtSiteURL.Text))
-        If objSP.ServerPath = "" Then
-            lblWarning.Text = "Please specify the URL of a SharePoint site."
+        Me.Cursor = Cursors.WaitCursor
+        objSP = fncConnectedSite()
+        If objSP Is Nothing Then
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
-
-        lblWarning.Text = "Please wait... connecting to site!"
-        lblWarning.Refresh()
-        Me.Cursor = Cursors.WaitCursor
-
-        If objSP.ConnectWebs(False) = False OrElse objSP.ConnectLists(False) = False Then
+        If objSP.ConnectLists(False) = False Then
             Me.Cursor = Cursors.Default
             lblWarning.Text = "Could not connect to the SharePoint site '" & objSP.ServerPath & "'. Check the URL and try again."
             Exit Sub
@@ -120,16 +137,8 @@ L0:
         On Error GoTo L0
 
         If blnSelectSettingsList Or blnManagerMode Then
-            objSP = New cSharePointConnection
-            objSP.ServerPath = fncClearEndSlash(Trim(txtSiteURL.Text))
-            If objSP.ServerPath = "" Then
-                lblWarning.Text = "Please specify the URL of a SharePoint site."
-                Exit Sub
-            End If
-            If objSP.ConnectWebs(False) = False Then
-                lblWarning.Text = "Could not connect to the SharePoint site '" & objSP.ServerPath & "'. Check the URL and try again."
-                Exit Sub
-            End If
+            objSP = fncConnectedSite()
+            If objSP Is Nothing Then Exit Sub
             SelectedSiteURL = objSP.ServerPath
             SelectedListName = TTS_SETTINGS_LIST
             SelectedListGUID = ""
