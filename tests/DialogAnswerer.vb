@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Answers the modal boxes opened while it lives. Each answer is "text=reply": the first unused one
-''' whose text the box shows is typed into its input box, picked in its list box or names the button
-''' to press; a box with no answer is closed. Keeps what each box showed.
+''' whose text the box shows is typed into its input box, picked in its list box or list view (a box
+''' whose list view is still empty waits for it to fill) or names the button to press; a box with no
+''' answer is closed. Keeps what each box showed.
 ''' </summary>
 Public Class DialogAnswerer
     Implements IDisposable
@@ -21,9 +22,10 @@ Public Class DialogAnswerer
     Private Sub subTick(sender As Object, e As EventArgs)
         For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList()
             If objForm.Visible AndAlso objForm.Modal AndAlso Not lstBefore.Contains(objForm) AndAlso Not lstAnswered.Contains(objForm) Then
+                Dim lstControls As List(Of Control) = fncControls(objForm)
+                If lstControls.OfType(Of ListView)().Any(Function(l) l.Visible AndAlso l.Items.Count = 0) Then Continue For
                 lstAnswered.Add(objForm)
                 AddHandler objForm.VisibleChanged, Sub() lstAnswered.Remove(objForm)
-                Dim lstControls As List(Of Control) = fncControls(objForm)
                 Dim strTexts As String = String.Join(" | ", lstControls.Select(Function(c) c.Text))
                 lstSeen.Add(objForm.Name & ": " & strTexts)
                 Dim strAnswer As String = lstAnswers.FirstOrDefault(Function(s) strTexts.Contains(Split(s, "=")(0)))
@@ -35,6 +37,12 @@ Public Class DialogAnswerer
                 strAnswer = Mid(strAnswer, InStr(strAnswer, "=") + 1)
                 For Each objBox As ListBox In lstControls.OfType(Of ListBox)()
                     objBox.SelectedIndex = objBox.FindString(strAnswer)
+                    strAnswer = "OK"
+                Next
+                For Each lvList As ListView In lstControls.OfType(Of ListView)().Where(Function(l) l.Visible)
+                    For Each lvItem As ListViewItem In lvList.Items
+                        lvItem.Selected = (lvItem.Text = strAnswer)
+                    Next
                     strAnswer = "OK"
                 Next
                 For Each txtBox As TextBox In lstControls.OfType(Of TextBox)().Where(Function(t) Not t.ReadOnly)

@@ -68,6 +68,44 @@ Public Class MappingTests
         End Using
     End Sub
 
+    ' Issue 14: another list picked in the dialog of a configured list is saved as an entry of its
+    ' own, and the configured list keeps its entry.
+    <Fact>
+    Public Sub OtherListPickedLeavesTheShownListsEntry()
+        Using w As New DialogAnswerer("Lists of the site=Archive")
+            Dim strSite As String = "/sites/map-other"
+            subUseSettingsSite(objFixture.strBaseURL, strSite)
+            Dim strArchiveKey As String = GetKeyName(fncNewTicketList(objFixture.strBaseURL, strSite, "Archive").ListSiteURL, "Archive")
+            objTeamSettings.objConfiguredListsMail.DicList.Remove(strArchiveKey)
+            Dim strKey As String = GetKeyName(fncNewTicketList(objFixture.strBaseURL, strSite, "Issues", "IS").ListSiteURL, "Issues")
+            subGetRootCurrent(Outlook.OlDefaultFolders.olFolderCalendar)
+            LoadSupportFields()
+            CommonConfiguredLists = objTeamSettings.objConfiguredListsMail
+            Dim fMapping As New fCommonMappings
+            fCommonMappingDialog = fMapping
+            fMapping.ConfigureListSetting = objTeamSettings.GetCommonConfigureListFromKey(strKey)
+            fMapping.LoadForm()
+            fMapping.Show()
+            Assert.True(fMapping.SelectSiteList())
+            Dim objGrid As AxfpSpread = fMapping.Controls.Find("FPS", True)(0)
+            For intRow As Integer = 1 To objGrid.DataRowCnt
+                Dim objName As Object = Nothing
+                objGrid.GetText(1, intRow, objName)
+                For intI As Integer = 0 To arrTicketColumns.GetUpperBound(0)
+                    If arrTicketColumns(intI, 0) = CStr(objName) Then objGrid.SetText(3, intRow, arrTicketColumns(intI, 1))
+                Next
+            Next
+            fMapping.Controls.Find("txtPrefix", True)(0).Text = "AR"
+            CType(fMapping.Controls.Find("cmdSave", True)(0), Button).PerformClick()
+
+            Dim objFresh As New cTeamSettings
+            objFresh.ReadSettingsData()
+            Assert.Equal({"IS", "Caller_x0020_Email"}, {objFresh.GetCommonConfigureListFromKey(strKey).PrefixCode, objFresh.GetCommonConfigureListFromKey(strKey).Mappings.GetSharePointField("SenderEmailAddress")})
+            Assert.Equal("AR", objFresh.GetCommonConfigureListFromKey(strArchiveKey).PrefixCode)
+            Assert.Empty(w.ErrorReports())
+        End Using
+    End Sub
+
     ' Issue 8: a ticket filled from the new-issue form carries the caller's e-mail address into
     ' its mapped column and into the notification text.
     <Fact>
@@ -84,6 +122,9 @@ Public Class MappingTests
 
             Assert.Equal("carl@example.com", fncTicketRows()(0).Attributes("ows_Caller_x0020_Email").Value)
             Assert.Equal("NI-" & strID & " Carl Caller <carl@example.com>", objData.ReplacePlaceHolderVariables("TIT_TICKET_ID TIT_CALLER_NAME <TIT_CALLER_EMAIL>", strID))
+            objData.dicList.Add("Resolved", "Yes")
+            objData.dicList.Add("ResolvedDate", "12/15/2026")
+            Assert.Equal("Yes on 12/15/2026", objData.ReplacePlaceHolderVariables("TIT_RESOLVED on TIT_RESOLVED_DATE", strID))
             Assert.Empty(w.ErrorReports())
         End Using
     End Sub

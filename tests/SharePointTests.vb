@@ -53,14 +53,15 @@ Public Class SharePointTests
     End Sub
 
     ' Issue 4: the statuses pushed reach the mapped status field of every configured list, open to
-    ' values of the user's own when the team allows them.
+    ' values of the user's own when the team allows them; a value with markup characters arrives as
+    ' typed.
     <Fact>
     Public Sub ChoiceValuesPushedReachEachListsField()
         Using w As New DialogAnswerer
             subUseSettingsSite(objFixture.strBaseURL, "/sites/sp-choices")
             fncNewTicketList(objFixture.strBaseURL, "/sites/sp-choices", "Issues", "IS")
             fncNewTicketList(objFixture.strBaseURL, "/sites/sp-choices", "Requests", "RQ")
-            objTeamSettings.dicProblemStatuses.FromString("Open:Closed")
+            objTeamSettings.dicProblemStatuses.FromString("Open:R&D <review>:Closed")
             objTeamSettings.intAllowOwnProblemStatusValue = 1
             objTeamSettings.UpdateChoiceListsToSharePoint(cTeamSettings.CHOICE_UPDATE.ProblemStatus)
 
@@ -69,7 +70,7 @@ Public Class SharePointTests
                 objSP.ServerPath = objFixture.strBaseURL & "/sites/sp-choices"
                 objSP.ConnectLists(False)
                 Dim objStatus As XmlNode = objSP.GetListFields(strList, True)("Status")
-                Assert.Equal({"Open", "Closed"}, objStatus.SelectNodes("*/*").Cast(Of XmlNode).Select(Function(n) n.InnerText))
+                Assert.Equal({"Open", "R&D <review>", "Closed"}, objStatus.SelectNodes("*/*").Cast(Of XmlNode).Select(Function(n) n.InnerText))
                 Assert.Equal("TRUE", objStatus.Attributes("FillInChoice").Value)
             Next
             Assert.Empty(w.ErrorReports())

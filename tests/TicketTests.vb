@@ -65,7 +65,8 @@ Public Class TicketTests
     End Sub
 
     ' Issue 10 "add": the reply's new text under its header goes on top of the ticket body with the
-    ' new attachment listed; the quoted mail is left out.
+    ' new attachment listed; the quoted mail is left out. Marked resolved, the ticket gets both the
+    ' resolved flag and the date.
     <Fact>
     Public Sub ReplyThreadedIntoTicketGoesOnTop()
         Using w As New DialogAnswerer
@@ -74,12 +75,37 @@ Public Class TicketTests
                 "<div style='border:none;border-top:solid #B5C4DF 1.0pt;padding:3.0pt 0in 0in 0in'><p>From: Help Desk</p></div>" &
                 "<p>Quoted question</p></body></html>", "after.txt")
 
-            ProcessEmailThreadInCaseItem(strID, ouiReply, EmailThreadEntries.Reply_Received)
+            ProcessEmailThreadInCaseItem(strID, ouiReply, EmailThreadEntries.Reply_Received, "", False, True)
 
             Dim strBody As String = GetIssueBodyFromSharepointItem(strID)
             Assert.Matches("(?s)^<html>.*?<body>\s*<DIV align=left>.*Reply received from <b>Carol Caller</b>.*Fixed now\..*New Attachments:.*/Attachments/" & strID & "/after\.txt'>after\.txt</a>.*It jams\.", strBody)
             Assert.DoesNotContain("Quoted question", strBody)
             Assert.Contains("/after.txt", fncAttachments(strID))
+            Assert.Equal("1", fncTicketRows()(0).Attributes("ows_Resolved")?.Value)
+            Assert.NotEqual("", fncTicketRows()(0).Attributes("ows_Resolved_x0020_Date")?.Value & "")
+            Assert.Empty(w.ErrorReports())
+        End Using
+    End Sub
+
+    ' Issue 14: a post, and a mail in rich text, are threaded into the ticket with their formatting.
+    <Fact>
+    Public Sub PostAndRichTextMailThreadedIntoTicket()
+        Using w As New DialogAnswerer
+            Dim strID As String = fncNewTicket("/sites/ticket-post", fncOutlookMail("Printer jams", "<html><body><p>It jams.</p></body></html>"))
+            Dim ouiPost As Object = ounCurrNameSpace.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox).Items.Add(Microsoft.Office.Interop.Outlook.OlItemType.olPostItem)
+            ouiPost.Subject = "Printer jams"
+            ouiPost.SenderName = "Carol Caller"
+            ouiPost.HTMLBody = "<html><body><p><b>Posted</b> note.</p></body></html>"
+            ouiPost.Save()
+            Dim ouiRTF = fncOutlookMail("RE: Printer jams", "<html><body><p><i>Rich</i> reply.</p></body></html>")
+            ouiRTF.BodyFormat = Microsoft.Office.Interop.Outlook.OlBodyFormat.olFormatRichText
+
+            ProcessEmailThreadInCaseItem(strID, ouiPost, EmailThreadEntries.Reply_Received)
+            ProcessEmailThreadInCaseItem(strID, ouiRTF, EmailThreadEntries.Reply_Received)
+
+            Dim strBody As String = GetIssueBodyFromSharepointItem(strID)
+            Assert.Contains("<b>Posted</b>", strBody)
+            Assert.Contains("<i>Rich</i>", strBody)
             Assert.Empty(w.ErrorReports())
         End Using
     End Sub

@@ -75,9 +75,8 @@ ErrHandl:
 23:     Call modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl, "OutlookFields.SetString")
     End Sub
     ''' <summary>
-    ''' Writes "name;type" pairs joined by ':' and leaves out SharePointField. Example: Subject with
-    ''' type 1 and Body with type 2 give "Subject;1:Body;2". Reading this back with FromString
-    ''' leaves SharePointField unset.
+    ''' Writes "name;type;field" entries joined by ':', the form FromString reads. Example: Subject
+    ''' with type 1 mapped to Title and Body with type 2 unmapped give "Subject;1;Title:Body;2;".
     ''' </summary>
     Public Function ToStringValues() As String
 1:      Dim strItem As String
@@ -89,7 +88,7 @@ ErrHandl:
 8:              If item IsNot Nothing Then
 9:                  With item
 10:                     strItem = .FieldName & ";"
-11:                     strItem = strItem & .FieldType
+11:                     strItem = strItem & .FieldType & ";" & .SharePointField
 12:                 End With
 
 13:                 If strTmp <> "" Then

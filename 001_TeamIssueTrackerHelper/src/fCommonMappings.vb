@@ -338,11 +338,11 @@ L0:
         If objSharePoint Is Nothing = False Then
 
             strXML = "<Method ID='1' Cmd='Update'>"
-            strXML = strXML & "<Field Name='ID'>" & strReportID & "</Field>"
-            strXML = strXML & "<Field Name ='" & strName & "' Type='Lookup'>" & strvalue & "</Field>"
+            strXML = strXML & "<Field Name='ID'>" & Security.SecurityElement.Escape(strReportID) & "</Field>"
+            strXML = strXML & "<Field Name ='" & Security.SecurityElement.Escape(strName) & "' Type='Lookup'>" & Security.SecurityElement.Escape(strvalue) & "</Field>"
             strXML = strXML & "</Method>"
-            ' Single quotes are swapped for double quotes after the values are inserted, so an
-            ' apostrophe in any value becomes a double quote too.
+            ' The values are escaped, apostrophes included, so only the quotes of the markup are
+            ' swapped for double quotes.
             strXML = Replace(strXML, "'", Chr(34))
 
             objResults = objSharePoint.UpdateListItems(strXML)
@@ -1017,8 +1017,9 @@ L0:
                 If LCase(strTemp) <> LCase(txtSharePointListURL.Text) Then
                     showProgressDialog()
 
-                    ' Unlike LoadCommonMappingDialog, this expects ConfigureListSetting to exist
-                    ' already.
+                    ' A new entry starts empty, so the entry of the list shown before is left as it
+                    ' was; it is replaced by the saved entry when the picked list is configured.
+                    ConfigureListSetting = New cConfiguredList
                     ConfigureListSetting.Mappings = New cMappings
 
                     Dim strTemp2 As String

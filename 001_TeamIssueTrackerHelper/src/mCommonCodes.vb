@@ -666,6 +666,7 @@ L0:
 		Dim collAttachments_Renamed As Object
 		
 		Dim ContentId As String
+		Dim intIndex As Integer
 		
 		On Error GoTo L2
 		
@@ -684,7 +685,9 @@ L0:
 		On Error GoTo L2
 		
 		If collAttachments_Renamed.Count > 0 Then
-			For	Each objAttachment_Renamed In collAttachments_Renamed
+			' A deleted attachment moves the later ones down, so the collection is walked from its end.
+			For intIndex = collAttachments_Renamed.Count To 1 Step -1
+				objAttachment_Renamed = collAttachments_Renamed.Item(intIndex)
 				
 				ContentId = ""
 				
@@ -696,7 +699,7 @@ L0:
 					objAttachment_Renamed.Delete()
 				End If
 				
-			Next objAttachment_Renamed
+			Next intIndex
 		End If
 		
 		objAttachment_Renamed = Nothing

@@ -151,7 +151,7 @@ L0:
     ''' it is mapped to ProblemStatus and intAllowOwnProblemStatusValue is set. Category and type
     ''' share one setting. VarList must be an array. An empty one, with UBound -1, gives no CHOICES
     ''' element, and Nothing raises an error that goes to the handler. Choice values are written
-    ''' unencoded, and any * in names or values becomes a double quote.
+    ''' HTML-encoded, and any * in names or values becomes a double quote.
     ''' </summary>
     Public Function ChoicesValuesSP(ByVal strName As String, ByVal strDisplayName As String, ByVal VarList As Object) As String
 
@@ -190,7 +190,7 @@ L0:
 
 220:        For Each aString In VarList
 
-230:            strString = strString & "<CHOICE>" & aString & "</CHOICE>"
+230:            strString = strString & "<CHOICE>" & fncHTMLEncode(aString) & "</CHOICE>"
             Next
 
 250:        strString = strString & "</CHOICES>"
@@ -416,7 +416,7 @@ L0:
 #Region "Update values/items/fields of a Case/item"
     ''' <summary>
     ''' Writes the body field to the existing item strReportID, with every CASE_ID_CID placeholder
-    ''' replaced by strReportID, plus an optional second field. Returns the ows_ID from the
+    ''' replaced by strReportID, plus the optional resolved and resolved-date fields. Returns the ows_ID from the
     ''' response, "" when there is none or the connection fails, and Nothing when objBodyNamePair is
     ''' Nothing. Attachments are uploaded only when the item came back, and in "Update" mode, so
     ''' files already on the item are skipped.
@@ -424,7 +424,8 @@ L0:
     Public Function UpdateCaseBodyInSharePoint(ByVal strReportID As String, _
                                                ByVal objBodyNamePair As cNameValuePair, _
                                          Optional ByVal objResolvedNamePair As cNameValuePair = Nothing, _
-                                         Optional ByVal dicAttachments As Dictionary(Of String, cNameValuePair) = Nothing) As String
+                                         Optional ByVal dicAttachments As Dictionary(Of String, cNameValuePair) = Nothing, _
+                                         Optional ByVal objResolvedDateNamePair As cNameValuePair = Nothing) As String
 
         On Error GoTo L0
 
@@ -491,6 +492,9 @@ L0:
             'add the resolve now subject
 140:        If objResolvedNamePair IsNot Nothing Then
 150:            strString = strString & fncAddField(objResolvedNamePair.FieldName, objResolvedNamePair.FieldValue)
+            End If
+            If objResolvedDateNamePair IsNot Nothing Then
+                strString = strString & fncAddField(objResolvedDateNamePair.FieldName, objResolvedDateNamePair.FieldValue)
             End If
 
 160:        strString = strString & "</Method>"

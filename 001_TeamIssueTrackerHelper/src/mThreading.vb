@@ -11,7 +11,7 @@ Public Module mThreading
         Automated_Message
     End Enum
     Public Sub ExtractAttachmentFilesFromOutlookItemToDictionary( _
-    ByVal objMailItem As Outlook.MailItem, _
+    ByVal objMailItem As Object, _
     ByVal strID As String, _
     ByRef dicAttachments As Dictionary(Of String, cNameValuePair))
 
@@ -97,6 +97,7 @@ L0:
 
 
         On Error Resume Next
+        My.Computer.FileSystem.CreateDirectory(strTempFolder)
         objMailItem.SaveAs(strHTMLFullPath, 5)
         Err.Clear()
 
@@ -322,6 +323,7 @@ L0:
 
         Dim objHTMLBodyCNVP As New cNameValuePair
         Dim objResolvedCNVP As cNameValuePair = Nothing
+        Dim objResolvedDateCNVP As cNameValuePair = Nothing
         Dim strDisplayName As String
         Dim strSharePointEntryURL As String
         Dim objCNVP As cNameValuePair
@@ -345,8 +347,8 @@ L0:
                 End With
             End If
             If objSelectedConfigureList.Mappings.dicList.ContainsKey("ResolvedDate") Then
-                objResolvedCNVP = New cNameValuePair
-                With objResolvedCNVP
+                objResolvedDateCNVP = New cNameValuePair
+                With objResolvedDateCNVP
                     .FieldName = GetSharePointFieldName("ResolvedDate")
                     .FieldValue = GetSharePointDate(Now)
                 End With
@@ -354,7 +356,7 @@ L0:
         End If
 
         strSharePointEntryURL = ""
-        strSharePointEntryURL = mSharePoint.UpdateCaseBodyInSharePoint(strID, objHTMLBodyCNVP, objResolvedCNVP, dicAttachments)
+        strSharePointEntryURL = mSharePoint.UpdateCaseBodyInSharePoint(strID, objHTMLBodyCNVP, objResolvedCNVP, dicAttachments, objResolvedDateCNVP)
 
         If strSharePointEntryURL <> "" Then
             If Entry <> EmailThreadEntries.Automated_Message Then

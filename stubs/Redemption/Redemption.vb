@@ -62,6 +62,13 @@ Namespace Redemption
             End Get
         End Property
 
+        ''' <summary>By position from 1.</summary>
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As Attachment
+            Get
+                Return New Attachment(colAttachments.Item(Index))
+            End Get
+        End Property
+
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Dim colSafe As New List(Of Attachment)
             For Each objAttachment As Object In colAttachments
