@@ -55,7 +55,8 @@ Public Class AdminTests
     End Sub
 
     ' A0: the site browsed to is saved: the settings list and its item are made there, the site is
-    ' stored in the registry and the team settings are cached from it.
+    ' stored in the registry and the team settings are cached from it. A site whose list can't be
+    ' set up is refused at each Save, and the stored site stays.
     <Fact>
     Public Sub DataSourceBrowsedAndSaved()
         Dim strURL As String = objFixture.strBaseURL & "/sites/adm-source"
@@ -72,6 +73,17 @@ Public Class AdminTests
             Assert.Equal("-1", ReadSettingFromRegistry("", "intAllowUntag"))
             Assert.True(fncSP(strURL, TTS_SETTINGS_LIST).SettingsListExists())
             Assert.Empty(a.ErrorReports())
+
+            Dim objListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            objListener.Start()
+            Dim strGone As String = "http://127.0.0.1:" & CType(objListener.LocalEndpoint, Net.IPEndPoint).Port & "/sites/gone"
+            objListener.Stop()
+            f = fncShow(Of frmManagerSettings)()
+            f.objControl.GetType().GetField("SettingsURL", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f.objControl, strGone)
+            subToolClick(f, "cmdSave")
+            subToolClick(f, "cmdSave")
+            Assert.False(f.IsSaved)
+            Assert.Equal(strURL, ReadSettingFromRegistry("", "SharePointSettingsSiteURL"))
         End Using
     End Sub
 
@@ -147,7 +159,7 @@ Public Class AdminTests
     End Sub
 
     ' A6: a new custom list is named, filled and saved, and pushed to the column mapped to it; a
-    ' second list of the same name is refused.
+    ' second list of the same name is refused, and then no list is shown.
     <Fact>
     Public Sub CustomListCreatedSavedAndPushed()
         Using a As New DialogAnswerer("custom list=Region", "custom list=Region", "Admin Process=Cancel")
@@ -160,6 +172,8 @@ Public Class AdminTests
             fncControl(f, "cboLists").SelectedIndex = 0
             CType(fncControl(f, "fps"), AxfpSpread).SetText(1, 1, "North")
             fncControl(f, "cboLists").SelectedIndex = 0
+            Assert.Equal(0, CType(fncControl(f, "fps"), AxfpSpread).MaxCols)
+            Assert.False(fncControl(f, "cmdDeleteList").Visible)
             subToolClick(f, "cmdSave")
             Assert.Equal({"North"}, fncStored().objCustomLists.DicList("Region").dicList.Keys)
             Assert.Equal("North", fncChoices(strURL, "Issues", "Region"))
@@ -167,11 +181,35 @@ Public Class AdminTests
         End Using
     End Sub
 
-    ' A7: an edited subject outlives a switch to another template and back, and is saved.
+    ' A6: a list renamed keeps the values typed in the grid just before the rename.
+    <Fact>
+    Public Sub CustomListRenamedKeepsItsEdits()
+        Using a As New DialogAnswerer("name for this custom list=Floor", "name for this custom list=Zone", "new name=Level")
+            fncTeam("adm-custom-rename")
+            Dim f As frmCustomLists = fncShow(Of frmCustomLists)()
+            Dim cboLists As ComboBox = fncControl(f, "cboLists")
+            Dim fps As AxfpSpread = fncControl(f, "fps")
+            cboLists.SelectedIndex = 0
+            fps.SetText(1, 1, "1st")
+            cboLists.SelectedIndex = 0
+            cboLists.SelectedItem = "Floor"
+            fps.SetText(1, 1, "2nd")
+            fncControl(f, "cmdRenameList").PerformClick()
+            subToolClick(f, "cmdSave")
+            Assert.Equal({"2nd"}, fncStored().objCustomLists.DicList("Level").dicList.Keys)
+            Assert.Empty(a.ErrorReports())
+        End Using
+    End Sub
+
+    ' A7: an edited subject outlives a switch to another template and back, and is saved; a first
+    ' template missing from the stored settings is shown and saved as its default.
     <Fact>
     Public Sub TemplateSubjectEditedAndSaved()
         Using a As New DialogAnswerer
             fncTeam("adm-templates")
+            objTeamSettings.MessageTemplates.SetValue(PRO_MESSAGETEMPLATE_DISPLAY(0), "")
+            objTeamSettings.SaveGlobalSettings(DBAction.con_INSERTORUPDATE)
+            objTeamSettings = fncStored()
             Dim f As frmTemplates = fncShow(Of frmTemplates)()
             fncControl(f, "txtSubject").Text = "Ticket TIT_TICKET_ID received"
             fncControl(f, "cmbTemplate").SelectedIndex = 1
@@ -179,6 +217,7 @@ Public Class AdminTests
             Assert.Equal("Ticket TIT_TICKET_ID received", fncControl(f, "txtSubject").Text)
             subToolClick(f, "cmdSave")
             Assert.Equal("Ticket TIT_TICKET_ID received", fncStored().MessageTemplates.GetValue("NotifyCallerOnNewTicketSubject"))
+            Assert.Contains("TIT_TICKET_ID", fncStored().MessageTemplates.GetValue(PRO_MESSAGETEMPLATE_DISPLAY(0)))
             Assert.Empty(a.ErrorReports())
         End Using
     End Sub

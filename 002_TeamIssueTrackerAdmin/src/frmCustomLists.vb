@@ -278,6 +278,8 @@ HandleEr:
         Else
             On Error Resume Next
 
+            ' With no list selected the lookup fails and no list is shown.
+            objCurrentList = Nothing
             objCurrentList = objTempCustomLists.dicList.Item(strListName)
 
             Err.Clear()
@@ -300,6 +302,8 @@ HandleEr:
 
                 subResize(True)
             Else
+                cmdDeleteList.Visible = False
+                cmdRenameList.Visible = False
                 subResize(False)
             End If
         End If
@@ -353,6 +357,8 @@ HandleEr:
                 ' The Tag is set to the new key before the combo box is rebuilt. Reselecting the
                 ' item saves the grid into the renamed list.
                 fps.Tag = strNewName
+                ' The grid's unsaved edits go into the list before the grid is refilled from it.
+                objCurrentList.ToObject(fps)
 
                 With fps
                     .MaxCols = 1

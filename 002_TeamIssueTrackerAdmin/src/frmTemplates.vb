@@ -279,16 +279,16 @@ PROC_ERR:
         Next
 
         'Clear if there are any other Tags
-        HTMLEditor.Tag = "0"
-        ' Setting SelectedIndex fires cmbTemplate_SelectedIndexChanged, which first saves into the
-        ' template at Tag "0".
+        HTMLEditor.Tag = ""
+        ' Setting SelectedIndex fires cmbTemplate_SelectedIndexChanged; with the Tag empty it saves
+        ' nothing, so the still empty editor does not overwrite the first template.
         cmbTemplate.SelectedIndex = 0
-        'Load the Template for the Message Item from the Team Settings
-        strTemplate = objTeamSettings.MessageTemplates.GetValue(PRO_MESSAGETEMPLATE_DISPLAY(0))
+        'Load the Template for the Message Item from the working copy, defaults filled in
+        strTemplate = tmpMessageTemplates.GetValue(PRO_MESSAGETEMPLATE_DISPLAY(0))
 
         HTMLEditor.HTML = strTemplate
 
-        txtSubject.Text = objTeamSettings.MessageTemplates.GetValue("NotifyCallerOnNewTicketSubject")
+        txtSubject.Text = tmpMessageTemplates.GetValue("NotifyCallerOnNewTicketSubject")
 
         Exit Sub
 

@@ -27,6 +27,8 @@ Module modErrorHandling
 
     Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
 
+        ' The source is read first, because On Error clears the error object.
+        Dim strSource As String = Err.Source
         ' Any failure while building or showing the report is swallowed, so the handler itself
         ' never raises.
         On Error GoTo L1
@@ -42,7 +44,7 @@ Module modErrorHandling
         strError = strError & "In Outlook version: " & mOutlookCode.OutlookVersion & vbNewLine
         strError = strError & "At Line: " & intErrorLine & vbNewLine
         strError = strError & "In Function: " & strSubRoutine & vbNewLine
-        strError = strError & "Source: " & Err.Source & vbNewLine
+        strError = strError & "Source: " & strSource & vbNewLine
         strError = strError & "Exception Number: " & intErrorNumber & vbNewLine
         strError = strError & "Exception Description: " & strErrorDescription & vbNewLine
         strError = strError & "OS:" & My.Computer.Info.OSVersion & " (" & My.Computer.Info.OSPlatform & ")" & vbNewLine
@@ -91,12 +93,12 @@ L1:
                 ' unsent.
                 .Save()
                 .Display()
-                Err.Clear()
             End With
 
             objMailItem = Nothing
 
             If Err.Number <> 0 Then MsgBox("Failed to send error email using MS Outlook!", MsgBoxStyle.Critical, "Team Issue Tracker Admin Process")
+            Err.Clear()
 
         End If
 

@@ -81,12 +81,13 @@ ErrorHandler:
 
             If TeamIssueTrackerHelper.mVariables.objTeamSettings Is Nothing Then TeamIssueTrackerHelper.mVariables.objTeamSettings = New TeamIssueTrackerHelper.cTeamSettings
             ' The settings are persisted and synced only after the list is found or created; on
-            ' failure the new URL stays in memory unsaved.
+            ' failure the stored settings are read back, so the next Save tries the new URL again.
             If TeamIssueTrackerHelper.mVariables.objTeamSettings.SetupSettingsDataList Then
                 TeamIssueTrackerHelper.mVariables.objMySettings.SaveSettings()
                 TeamIssueTrackerHelper.mCommonCodes.SyncTeamSettingsFromSharePointList()
                 SaveGlobalSettings = True
             Else
+                TeamIssueTrackerHelper.mVariables.objMySettings.ReadSettings()
                 lblWarning.Text = "There is a problem in creating/accessing the Settings Data from the Team Issue Tracking list under '" & SettingsURL & "'"
                 SaveGlobalSettings = False
             End If
