@@ -613,8 +613,9 @@ ErrorHandler:
                         blnExists = False
                     Else
                         If objSettingsDataSharePoint.AddSettingItem = False Then
-                            blnError = True
                             blnExists = False
+                        Else
+                            blnError = True
                         End If
                     End If
                 End If
@@ -626,7 +627,7 @@ ErrorHandler:
 
             End If
             ' blnError True means the defaults get seeded. It is set after a new list, its fields
-            ' and the item are all created, and also when adding a missing item fails. Either way
+            ' and the item are all created, and also after a missing item is added. Either way
             ' InitializeSettingsListData runs before SaveInitialSettings, so the first save writes
             ' those values.
             If blnError Then

@@ -176,6 +176,7 @@ L0:
 		strKey_Renamed = "Software\PeldeNor\TIT" & "\" & EncodeFolderPath(strListRegistryKey)
 		
 		bSuccess = DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, strKey_Renamed)
+		DeleteCommonRegistryKey = bSuccess
 		
 		Err.Clear()
 		
@@ -191,6 +192,7 @@ L0:
 		strKey_Renamed = "Software\PeldeNor\TIT" & "\" & EncodeFolderPath(strRootFolderPath) & "\" & EncodeFolderPath(strListRegistryKey)
 		
 		bSuccess = DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, strKey_Renamed)
+		DeleteRegistryKey = bSuccess
 		
 		Err.Clear()
 		
@@ -419,6 +421,7 @@ L0:
 		Exit Function
 L0: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "App.SyncTeamSettingsFromSharePointList")
+		Call EndProgressDialog()
 	End Function
 	
 	Public Sub showProgressDialog()
@@ -585,6 +588,7 @@ L0:
 		Exit Function
 L0: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SaveResponseFlagToOutlookItem")
+		SaveResponseFlagToOutlookItem = False
 		
 	End Function
 	Public Function GetPrefixCodeAndID(ByVal strID As String, ByVal strPrefixCode As String, Optional ByVal blnBracket As Boolean = True) As String
@@ -771,6 +775,7 @@ L2:
 		Exit Function
 L0: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "UpdateResponseFlagToOutlookItem")
+		UpdateResponseFlagToOutlookItem = False
 		
 	End Function
 	

@@ -645,7 +645,7 @@ L0:
             lngEnd = InStr(lngStart, strHTMLDOC_TOP, "</BODY>")
 
             If lngEnd = 0 Then
-                lngEnd = Len(strHTMLDOC_TOP)
+                lngEnd = Len(strHTMLDOC_TOP) + 1
             End If
 
 

@@ -27,6 +27,8 @@ Public Module modErrorHandling
     '''''''''''''''''''''''''''''''''''''''''
     ''' Core error handling function
     Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
+        ' The source is read first, because On Error clears the error object.
+        Dim strSource As String = Err.Source
         ' Any error while building or showing the report jumps to L1, is cleared, and the sub
         ' exits, so the handler never raises an error of its own.
         On Error GoTo L1
@@ -45,7 +47,7 @@ Public Module modErrorHandling
         ''' Specifics of error
         strReport = strReport & "At Line: " & intErrorLine & vbCrLf
         strReport = strReport & "In Function: " & strSubRoutine & vbCrLf
-        strReport = strReport & "Source: " & Err.Source & vbCrLf
+        strReport = strReport & "Source: " & strSource & vbCrLf
         strReport = strReport & "Exception Number: " & intErrorNumber & vbCrLf
         strReport = strReport & "Exception Description: " & strErrorDescription & vbCrLf
 
@@ -108,7 +110,6 @@ L1:
                 ' The message is only displayed, not sent; the user sends it from the Outlook
                 ' window.
                 .Display()
-                Err.Clear()
 
             End With
 
@@ -118,6 +119,7 @@ L1:
 
                 MsgBox("Failed to send error email using MS Outlook!", 16, "Team Issue Tracker Helper")
             End If
+            Err.Clear()
         End If
 
         oEmail = Nothing
