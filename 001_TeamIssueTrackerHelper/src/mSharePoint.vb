@@ -416,9 +416,9 @@ L0:
 #Region "Update values/items/fields of a Case/item"
     ''' <summary>
     ''' Writes the body field to the existing item strReportID, with every CASE_ID_CID placeholder
-    ''' replaced by strReportID, plus the optional resolved and resolved-date fields. Returns the ows_ID from the
-    ''' response, "" when there is none or the connection fails, and Nothing when objBodyNamePair is
-    ''' Nothing. Attachments are uploaded only when the item came back, and in "Update" mode, so
+    ''' replaced by strReportID, plus the optional resolved and resolved-date fields. Returns the
+    ''' ows_ID from the response, "" when there is none or the connection fails, and Nothing when
+    ''' objBodyNamePair is Nothing. Attachments are uploaded only when the item came back, and in "Update" mode, so
     ''' files already on the item are skipped.
     ''' </summary>
     Public Function UpdateCaseBodyInSharePoint(ByVal strReportID As String, _
