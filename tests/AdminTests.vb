@@ -74,10 +74,7 @@ Public Class AdminTests
             Assert.True(fncSP(strURL, TTS_SETTINGS_LIST).SettingsListExists())
             Assert.Empty(a.ErrorReports())
 
-            Dim objListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-            objListener.Start()
-            Dim strGone As String = "http://127.0.0.1:" & CType(objListener.LocalEndpoint, Net.IPEndPoint).Port & "/sites/gone"
-            objListener.Stop()
+            Dim strGone As String = "http://127.0.0.1:" & SharePointFixture.fncFreePort() & "/sites/gone"
             f = fncShow(Of frmManagerSettings)()
             f.objControl.GetType().GetField("SettingsURL", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f.objControl, strGone)
             subToolClick(f, "cmdSave")

@@ -12,11 +12,16 @@ Public Class SharePointFixture
     Public ReadOnly strBaseURL As String
     Private ReadOnly objProcess As Process
 
-    Public Sub New()
+    ''' <summary>A loopback port that nothing listens on now.</summary>
+    Public Shared Function fncFreePort() As Integer
         Dim objListener As New TcpListener(IPAddress.Loopback, 0)
         objListener.Start()
-        Dim intPort As Integer = CType(objListener.LocalEndpoint, IPEndPoint).Port
+        fncFreePort = CType(objListener.LocalEndpoint, IPEndPoint).Port
         objListener.Stop()
+    End Function
+
+    Public Sub New()
+        Dim intPort As Integer = fncFreePort()
 
         Dim strExe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SharePointStandIn.exe")
         Dim objInfo As New ProcessStartInfo("mono", """" & strExe & """ " & intPort & " ""Ann Admin <ann@example.com>"" ""Tom Tech <tom@example.com>""")
