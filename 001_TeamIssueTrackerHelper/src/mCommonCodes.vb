@@ -52,30 +52,30 @@ L0:
 	End Sub
 	Private Function AddHTTPToSite(ByVal strRawURL As String) As String
 		
-		Dim Str_Renamed As String
+		Dim strURL As String
 		
 		On Error Resume Next
 		
-		Str_Renamed = strRawURL
+		strURL = strRawURL
 		
-		If Right(Str_Renamed, 1) <> "/" Then
-			Str_Renamed = Str_Renamed & "/"
+		If Right(strURL, 1) <> "/" Then
+			strURL = strURL & "/"
 		End If
 		
-		Str_Renamed = LCase(Str_Renamed)
+		strURL = LCase(strURL)
 		
 		' Input shorter than 8 characters, after the slash is added, returns an empty string.
-		If Len(Str_Renamed) < 8 Then
+		If Len(strURL) < 8 Then
 			Exit Function
 		End If
 		
-		If Left(Str_Renamed, 7) <> "http://" Then
-			If Left(Str_Renamed, 8) <> "https://" Then
-				Str_Renamed = "http://" & Str_Renamed
+		If Left(strURL, 7) <> "http://" Then
+			If Left(strURL, 8) <> "https://" Then
+				strURL = "http://" & strURL
 			End If
 		End If
 		
-		AddHTTPToSite = Str_Renamed
+		AddHTTPToSite = strURL
 		
 		Err.Clear()
 		
@@ -102,13 +102,8 @@ L0:
 	End Function
 	Public Function EncodeFolderPath(ByVal strPath As String) As String
 		
-		Dim Temp_string As String
-		
-		
 		' "\" separates registry subkeys, so it is replaced to keep a whole path as one key name.
-		Temp_string = Replace(strPath, "\", "*")
-		
-		EncodeFolderPath = Temp_string
+		EncodeFolderPath = Replace(strPath, "\", "*")
 		
 	End Function
 	
@@ -135,26 +130,26 @@ L0:
 	End Sub
 	Public Function ReadSettingFromRegistry(ByVal strSection As String, ByVal strFieldName As String, Optional ByVal byDefaultVal As String = "") As String
 		
-		Dim strKey_Renamed As String
+		Dim strKey As String
 		
 		If strSection = "" Then
-			strKey_Renamed = "Software\PeldeNor\TIT"
+			strKey = "Software\PeldeNor\TIT"
 		Else
-			strKey_Renamed = "Software\PeldeNor\TIT\" & strSection
+			strKey = "Software\PeldeNor\TIT\" & strSection
 		End If
 		
-		Dim strRead_Renamed As String
+		Dim strValue As String
 		
 		On Error Resume Next
 		
-		strRead_Renamed = ReadFromRegistry(Microsoft.Win32.RegistryHive.CurrentUser, strKey_Renamed, strFieldName, "")
+		strValue = ReadFromRegistry(Microsoft.Win32.RegistryHive.CurrentUser, strKey, strFieldName, "")
 		
 		' A stored empty value cannot be told apart from a missing one; both give byDefaultVal.
-		If strRead_Renamed = "" Then
-			strRead_Renamed = byDefaultVal
+		If strValue = "" Then
+			strValue = byDefaultVal
 		End If
 		
-		ReadSettingFromRegistry = strRead_Renamed
+		ReadSettingFromRegistry = strValue
 		
 		Err.Clear()
 		
@@ -162,20 +157,20 @@ L0:
 L0: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ReadSettingFromRegistry")
 		
-		ReadSettingFromRegistry = strRead_Renamed
+		ReadSettingFromRegistry = strValue
 		
 	End Function
 	Public Function DeleteCommonRegistryKey(ByVal strListRegistryKey As String) As Boolean
 		
-		Dim strKey_Renamed As String
+		Dim strKey As String
 		On Error Resume Next
 		
 		Dim bSuccess As Boolean
 		DeleteCommonRegistryKey = False
 		
-		strKey_Renamed = "Software\PeldeNor\TIT" & "\" & EncodeFolderPath(strListRegistryKey)
+		strKey = "Software\PeldeNor\TIT" & "\" & EncodeFolderPath(strListRegistryKey)
 		
-		bSuccess = DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, strKey_Renamed)
+		bSuccess = DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, strKey)
 		DeleteCommonRegistryKey = bSuccess
 		
 		Err.Clear()
@@ -183,15 +178,15 @@ L0:
 	End Function
 	Public Function DeleteRegistryKey(ByVal strListRegistryKey As String) As Boolean
 		
-		Dim strKey_Renamed As String
+		Dim strKey As String
 		On Error Resume Next
 		
 		Dim bSuccess As Boolean
 		DeleteRegistryKey = False
 		
-		strKey_Renamed = "Software\PeldeNor\TIT" & "\" & EncodeFolderPath(strRootFolderPath) & "\" & EncodeFolderPath(strListRegistryKey)
+		strKey = "Software\PeldeNor\TIT" & "\" & EncodeFolderPath(strRootFolderPath) & "\" & EncodeFolderPath(strListRegistryKey)
 		
-		bSuccess = DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, strKey_Renamed)
+		bSuccess = DeleteKey(Microsoft.Win32.RegistryHive.CurrentUser, strKey)
 		DeleteRegistryKey = bSuccess
 		
 		Err.Clear()
@@ -214,14 +209,10 @@ L0:
 	End Function
 	Public Function GetRandom(ByVal Lowerbound As Long, ByVal Upperbound As Long)
 		
-		Dim ReturnValue As Object
-		
-		
 		Randomize
 		' Rnd is below 1, so the result runs from Lowerbound to Upperbound - 1. For example, (1,
 		' 10) gives 1 to 9. Randomize reseeds on every call.
-		ReturnValue = Int(((Upperbound - Lowerbound) * Rnd) + Lowerbound)
-		GetRandom = ReturnValue
+		GetRandom = Int(((Upperbound - Lowerbound) * Rnd) + Lowerbound)
 	End Function
 	
 	Public Sub EndProgressDialog()
@@ -261,7 +252,7 @@ L0:
 	
 	Public Function GetCaseBodyOptimizedForSharePoint(ByVal objSafeItem As Object, Optional ByVal strID As String = "") As String
 		
-		Dim objItem_Renamed As Object
+		Dim objAttachment As Object
 		
 		Dim strReplacement As String
 		
@@ -277,17 +268,17 @@ L0:
 		
 		strHTMLBody = objSafeItem.HTMLBody
 		
-		For	Each objItem_Renamed In objSafeItem.Attachments
+		For	Each objAttachment In objSafeItem.Attachments
 			
 			ContentId = ""
 			
 			' The value read here is matched against "cid:" references in the HTML body. Each
 			' match is pointed at the attachment's file under the list's Attachments folder.
-			ContentId = Trim(objItem_Renamed.Fields(923926558))
+			ContentId = Trim(objAttachment.Fields(923926558))
 			
 			If ContentId <> "" Then
 				
-				strUpdatedBody = getSharePointFriendlyFileName((objItem_Renamed.filename))
+				strUpdatedBody = getSharePointFriendlyFileName((objAttachment.filename))
 				
 				' Without an ID, "**X**" stands in the path where the ticket ID would go.
 				If strID = "" Then
@@ -300,7 +291,7 @@ L0:
 				
 			End If
 			
-		Next objItem_Renamed
+		Next objAttachment
 		
 		Dim strBodyHTML As String
 		
@@ -353,7 +344,7 @@ L0:
 	End Function
 	Public Function GetOutlookFolderFromStoreIDEntryID(ByVal StoreID As String, ByVal EntryID As String)
 		
-		Dim objOutFolder_Renamed As Outlook.MAPIFolder
+		Dim objOutFolder As Outlook.MAPIFolder
 		
 		On Error GoTo L0
 		
@@ -365,14 +356,14 @@ L0:
 		
 		If Not ounCurrNameSpace Is Nothing Then
 			On Error Resume Next
-			objOutFolder_Renamed = ounCurrNameSpace.GetFolderFromID(EntryID, StoreID)
+			objOutFolder = ounCurrNameSpace.GetFolderFromID(EntryID, StoreID)
 			Err.Clear()
-			If Not objOutFolder_Renamed Is Nothing Then
-				GetOutlookFolderFromStoreIDEntryID = objOutFolder_Renamed
+			If Not objOutFolder Is Nothing Then
+				GetOutlookFolderFromStoreIDEntryID = objOutFolder
 			End If
 		End If
 		
-		objOutFolder_Renamed = Nothing
+		objOutFolder = Nothing
 		
 		Exit Function
 L0: 
@@ -449,13 +440,13 @@ L0:
 	
 	Public Sub AllowOnlyNumericInTextBox(ByRef KeyChar As Char)
 		
-		Dim Asc_Renamed As Long
+		Dim lngCharCode As Long
 		
-		Asc_Renamed = Asc(KeyChar)
+		lngCharCode = Asc(KeyChar)
 		
 		' 8 is Backspace and is let through so the user can still delete. Any other rejected key
 		' is turned into Chr(0).
-		If (Asc_Renamed < Asc("0") Or Asc_Renamed > Asc("9")) And Asc_Renamed <> 8 Then
+		If (lngCharCode < Asc("0") Or lngCharCode > Asc("9")) And lngCharCode <> 8 Then
 			KeyChar = (Chr(0))
 		End If
 		
@@ -464,11 +455,11 @@ L0:
 	End Sub
 	Public Sub AllowOnlyAlphaNumericInTextBox(ByRef KeyChar As Char)
 		
-		Dim Asc_Renamed As Long
+		Dim lngCharCode As Long
 		
-		Asc_Renamed = Asc(KeyChar)
+		lngCharCode = Asc(KeyChar)
 		
-		If (Asc_Renamed < Asc("A") Or Asc_Renamed > Asc("Z")) And (Asc_Renamed < Asc("a") Or Asc_Renamed > Asc("z")) And (Asc_Renamed < Asc("0") Or Asc_Renamed > Asc("9")) And Asc_Renamed <> 8 Then
+		If (lngCharCode < Asc("A") Or lngCharCode > Asc("Z")) And (lngCharCode < Asc("a") Or lngCharCode > Asc("z")) And (lngCharCode < Asc("0") Or lngCharCode > Asc("9")) And lngCharCode <> 8 Then
 			KeyChar = (Chr(0))
 		End If
 		
@@ -666,8 +657,8 @@ L0:
 	End Function
 	Public Sub RemoveAllAttachmentsFromOutlookItem(ByRef ouiSource As Object)
 		
-		Dim objAttachment_Renamed As Object
-		Dim collAttachments_Renamed As Object
+		Dim objAttachment As Object
+		Dim collAttachments As Object
 		
 		Dim ContentId As String
 		Dim intIndex As Integer
@@ -679,7 +670,7 @@ L0:
 		End If
 		
 		On Error Resume Next
-		collAttachments_Renamed = ouiSource.Attachments
+		collAttachments = ouiSource.Attachments
 		
 		If Err.Number <> 0 Then
 			Err.Clear()
@@ -688,26 +679,26 @@ L0:
 		
 		On Error GoTo L2
 		
-		If collAttachments_Renamed.Count > 0 Then
+		If collAttachments.Count > 0 Then
 			' A deleted attachment moves the later ones down, so the collection is walked from its end.
-			For intIndex = collAttachments_Renamed.Count To 1 Step -1
-				objAttachment_Renamed = collAttachments_Renamed.Item(intIndex)
+			For intIndex = collAttachments.Count To 1 Step -1
+				objAttachment = collAttachments.Item(intIndex)
 				
 				ContentId = ""
 				
-				ContentId = Trim(objAttachment_Renamed.Fields(923926558))
+				ContentId = Trim(objAttachment.Fields(923926558))
 				
 				' Attachments with a value in this field are kept, because the body refers to them
 				' through "cid:" links. Only the others are deleted.
 				If ContentId = "" Then
-					objAttachment_Renamed.Delete()
+					objAttachment.Delete()
 				End If
 				
 			Next intIndex
 		End If
 		
-		objAttachment_Renamed = Nothing
-		collAttachments_Renamed = Nothing
+		objAttachment = Nothing
+		collAttachments = Nothing
 		
 		Exit Sub
 L2: 
@@ -1082,17 +1073,17 @@ L0:
 		
 		On Error GoTo L0
 		
-		Dim Temp_string As String
+		Dim strEncoded As String
 		
-		Temp_string = strValue
+		strEncoded = strValue
 		
 		' Swaps the separators ":", ";" and "," for markers so a value can sit inside a delimited
 		' list. DecodeValue restores it only when the original text contains none of the markers.
-		Temp_string = Replace(Temp_string, ":", "_COLON_")
-		Temp_string = Replace(Temp_string, ";", "_SCOLON_")
-		Temp_string = Replace(Temp_string, ",", "_COMMA_")
+		strEncoded = Replace(strEncoded, ":", "_COLON_")
+		strEncoded = Replace(strEncoded, ";", "_SCOLON_")
+		strEncoded = Replace(strEncoded, ",", "_COMMA_")
 		
-		EncodeValue = Temp_string
+		EncodeValue = strEncoded
 		
 		Exit Function
 L0: 
@@ -1103,15 +1094,15 @@ L0:
 		
 		On Error GoTo L0
 		
-		Dim Temp_string As String
+		Dim strDecoded As String
 		
-		Temp_string = strValue
+		strDecoded = strValue
 		
-		Temp_string = Replace(Temp_string, "_COLON_", ":")
-		Temp_string = Replace(Temp_string, "_SCOLON_", ";")
-		Temp_string = Replace(Temp_string, "_COMMA_", ",")
+		strDecoded = Replace(strDecoded, "_COLON_", ":")
+		strDecoded = Replace(strDecoded, "_SCOLON_", ";")
+		strDecoded = Replace(strDecoded, "_COMMA_", ",")
 		
-		DecodeValue = Temp_string
+		DecodeValue = strDecoded
 		
 		Exit Function
 L0: 
@@ -1125,15 +1116,11 @@ L0:
 		Dim oufNewFolder As Outlook.MAPIFolder
 		Dim strTargetFolder As String
 		
-		Dim objItem_Renamed As Object
-		
 		' 1 files the item into a "Tickets" subfolder of its current folder, and 2 into the
 		' configured folder path. Any other value leaves the item in place.
 		If objClientSettings.intMoveProcessedEmailsTo = 1 Then
 			
-			objItem_Renamed = ouiItem
-			
-			MoveProcessedItemToSubfolder(objItem_Renamed.Parent, ouiItem)
+			MoveProcessedItemToSubfolder(ouiItem.Parent, ouiItem)
 			
 		ElseIf objClientSettings.intMoveProcessedEmailsTo = 2 Then
 			
@@ -1166,31 +1153,31 @@ L1:
 		
 		On Error GoTo L0
 		
-		Dim oufNewFolder_Temp As Outlook.MAPIFolder
+		Dim oufNewFolder As Outlook.MAPIFolder
 		Dim oufSubFolder As Outlook.MAPIFolder
-		oufNewFolder_Temp = Nothing
+		oufNewFolder = Nothing
 		
 		' An item already in a folder named "Tickets" is not moved, so no "Tickets" folder gets
 		' nested inside another. Names are compared without case.
 		If UCase(oufFolder.Name) <> UCase(TIT_TICKET_FOLDER) Then
 			For	Each oufSubFolder In oufFolder.Folders
 				If UCase(oufSubFolder.Name) = UCase(TIT_TICKET_FOLDER) Then
-					oufNewFolder_Temp = oufSubFolder
+					oufNewFolder = oufSubFolder
 					Exit For
 				End If
 			Next oufSubFolder
-			If oufNewFolder_Temp Is Nothing Then
+			If oufNewFolder Is Nothing Then
 				' The subfolder is created on first use.
-				oufNewFolder_Temp = oufFolder.Folders.Add(TIT_TICKET_FOLDER)
+				oufNewFolder = oufFolder.Folders.Add(TIT_TICKET_FOLDER)
 			End If
 			
-			If Not oufNewFolder_Temp Is Nothing Then
-				ouiItem.Move(oufNewFolder_Temp)
+			If Not oufNewFolder Is Nothing Then
+				ouiItem.Move(oufNewFolder)
 			End If
 			
 		End If
 		
-		oufNewFolder_Temp = Nothing
+		oufNewFolder = Nothing
 		
 		Exit Sub
 L0: 
