@@ -12,7 +12,7 @@ Module modExample
 
     Sub Main(ByVal aryArgs() As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim ouiMail As Object
         Dim strID As String
@@ -49,7 +49,7 @@ Module modExample
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Example.Main")
     End Sub
 

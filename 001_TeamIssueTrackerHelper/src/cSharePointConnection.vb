@@ -77,7 +77,7 @@ Public Class cSharePointConnection
     ''' not; the failure is reported only when blnShowError is set.
     ''' </summary>
     Public Function ConnectLists(ByVal blnShowError As Boolean) As Boolean
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     objSOAPLists = New ListService.Lists
 30:     objSOAPLists.Url = fncServiceURL("Lists.asmx")
@@ -85,7 +85,7 @@ Public Class cSharePointConnection
 50:     objSOAPLists.GetListCollection()
 60:     ConnectLists = True
         Exit Function
-L0:
+ErrorHandler:
 70:     If blnShowError Then subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.ConnectLists")
     End Function
 
@@ -94,7 +94,7 @@ L0:
     ''' not; the failure is reported only when blnShowError is set.
     ''' </summary>
     Public Function ConnectWebs(ByVal blnShowError As Boolean) As Boolean
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim objSOAPWebs As New WebService.Webs
 
 20:     objSOAPWebs.Url = fncServiceURL("Webs.asmx")
@@ -102,7 +102,7 @@ L0:
 40:     objSOAPWebs.GetWeb(fncClearEndSlash(ServerPath))
 50:     ConnectWebs = True
         Exit Function
-L0:
+ErrorHandler:
 60:     If blnShowError Then subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.ConnectWebs")
     End Function
 
@@ -111,7 +111,7 @@ L0:
     ''' not know the address or cannot be reached (reported only when blnShowError is set).
     ''' </summary>
     Public Function ConnectUser(ByVal strEmail As String, ByVal blnShowError As Boolean) As String
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim objSOAPUsers As New UsersService.UserGroup
         Dim objResult As XmlNode
         Dim objUser As XmlNode
@@ -128,7 +128,7 @@ L0:
             End If
         Next
         Exit Function
-L0:
+ErrorHandler:
 100:    If blnShowError Then subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.ConnectUser")
     End Function
 
@@ -159,12 +159,12 @@ L0:
     ''' not exist or cannot be read (reported only when blnShowError is set).
     ''' </summary>
     Public Function GetListInfo(ByVal strListGUID As String, ByVal strListName As String, ByVal blnShowError As Boolean) As XmlNode
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     If strListGUID <> "" Then strListName = strListGUID
 30:     GetListInfo = objSOAPLists.GetList(strListName)
         Exit Function
-L0:
+ErrorHandler:
 40:     If blnShowError Then subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.GetListInfo")
     End Function
 
@@ -210,12 +210,12 @@ L0:
     ''' Creates the custom list ListName with the description given.
     ''' </summary>
     Public Function AddList(ByVal strDescription As String) As Boolean
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     objSOAPLists.AddList(ListName, strDescription, CUSTOM_LIST_TEMPLATE)
 30:     AddList = True
         Exit Function
-L0:
+ErrorHandler:
 40:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.AddList")
     End Function
 
@@ -223,11 +223,11 @@ L0:
     ''' Adds to the list the fields of a run of Method elements, each holding one Field.
     ''' </summary>
     Public Function AddNewFields(ByVal strFieldsXML As String) As Boolean
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     AddNewFields = fncUpdateListSucceeded(objSOAPLists.UpdateList(fncListRef(), Nothing, fncWrapXML("Fields", strFieldsXML), Nothing, Nothing, ""))
         Exit Function
-L0:
+ErrorHandler:
 30:     subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strFieldsXML, Err.Number, Erl, "cSharePointConnection.AddNewFields")
     End Function
 
@@ -242,13 +242,13 @@ L0:
     ''' Creates the one settings item, found later by its Title.
     ''' </summary>
     Public Function AddSettingItem() As Boolean
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim objResult As XmlNode
 
 20:     objResult = UpdateListItems("<Method ID=""1"" Cmd=""New"">" & fncAddField("Title", SETTINGS_ITEM_TITLE) & "</Method>")
 30:     AddSettingItem = (objResult.FirstChild.ChildNodes(0).InnerText = "0x00000000")
         Exit Function
-L0:
+ErrorHandler:
 40:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.AddSettingItem")
     End Function
 
@@ -257,14 +257,14 @@ L0:
     ''' name given the field keeps its present one.
     ''' </summary>
     Public Function PopulateListValuesToChoiceField(ByVal strField As String, ByVal strDisplayName As String, ByVal VarList As Object) As Boolean
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     If strDisplayName = "" Then
 30:         strDisplayName = GetListFields(fncListRef(), True).Item(strField).Attributes("DisplayName").Value
         End If
 40:     PopulateListValuesToChoiceField = UpdateFields(ChoicesValuesSP(strField, strDisplayName, VarList))
         Exit Function
-L0:
+ErrorHandler:
 50:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.PopulateListValuesToChoiceField")
     End Function
 
@@ -273,13 +273,13 @@ L0:
     ''' images is kept. Other data types have no schema to change and return False.
     ''' </summary>
     Public Function UpdateSharePointCaseFieldSchema(ByVal strField As String, ByVal strDisplayName As String, ByVal strDataType As String) As Boolean
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     If strDataType = "Note" Then
 30:         UpdateSharePointCaseFieldSchema = UpdateFields(NoteFieldRTF(strField, strDisplayName))
         End If
         Exit Function
-L0:
+ErrorHandler:
 40:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cSharePointConnection.UpdateSharePointCaseFieldSchema")
     End Function
 

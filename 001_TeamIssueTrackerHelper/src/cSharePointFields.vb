@@ -14,7 +14,7 @@ Public Class cSharePointField
     ''' Hidden and ReadOnly are True only when the node says TRUE.
     ''' </summary>
     Public Sub FromXML(ByVal xFieldNode As XmlNode)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Name = GetAttribute(xFieldNode, "Name")
         Caption = GetAttribute(xFieldNode, "DisplayName")
@@ -23,7 +23,7 @@ Public Class cSharePointField
         bReadOnly = (UCase(GetAttribute(xFieldNode, "ReadOnly")) = "TRUE")
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SharePointField.FromXML")
     End Sub
 
@@ -54,7 +54,7 @@ Public Class cSharePointFields
         Dim strTypes As String
         Dim strList As String = ""
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' The SharePoint field types each Outlook data type may be written to, between ";".
         Select Case CStr(objDataType)
@@ -95,7 +95,7 @@ Public Class cSharePointFields
         ToDropDownList = strList
 
         Exit Function
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SharePointFields.ToDropDownList")
     End Function
 

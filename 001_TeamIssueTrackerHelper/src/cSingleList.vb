@@ -15,7 +15,7 @@ Public Class cSingleList
         Dim varItem As Object
         Dim strValue As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         dicList = New Dictionary(Of String, String)
         For Each varItem In Split(StringToParse, ROW_SEPARATOR)
@@ -26,7 +26,7 @@ Public Class cSingleList
         Next
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SingleList.FromString")
     End Sub
 
@@ -38,7 +38,7 @@ L0:
         Dim strValue As String
         Dim strTmp As String = ""
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         For Each strValue In dicList.Values
             If strTmp <> "" Then strTmp = strTmp & ROW_SEPARATOR
@@ -47,7 +47,7 @@ L0:
         ToStringText = strTmp
 
         Exit Function
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SingleList.ToStringText")
     End Function
 
@@ -59,7 +59,7 @@ L0:
         Dim strValue As String
         Dim intI As Integer
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim varTmp = New Object(dicList.Count - 1, 0) {}
         For Each strValue In dicList.Values
@@ -69,7 +69,7 @@ L0:
         ToArray = varTmp
 
         Exit Function
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SingleList.ToArray")
     End Function
 
@@ -82,7 +82,7 @@ L0:
         Dim varItem As Object
         Dim strValue As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         dicList = New Dictionary(Of String, String)
         For intRowIndex = 1 To fps.DataRowCnt
@@ -95,7 +95,7 @@ L0:
         Next
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SingleList.ToObject")
     End Sub
 

@@ -9,14 +9,14 @@ Public Class fChooseCommonLists
     ''' collection of configured lists.
     ''' </summary>
     Private Sub fChooseCommonLists_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         SelectedKey = ""
         CommonConfiguredLists = objTeamSettings.objConfiguredListsMail
         CommonConfiguredLists.ToListView(lvLists)
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fChooseCommonLists.Load")
     End Sub
 
@@ -36,7 +36,7 @@ L0:
     ''' that remain.
     ''' </summary>
     Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If lvLists.SelectedItems.Count = 0 Then Exit Sub
 
@@ -46,7 +46,7 @@ L0:
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fChooseCommonLists.cmdDelete_Click")
     End Sub
 

@@ -24,7 +24,7 @@ Public Class fChooseSharePointList
     Private strSavedListName As String = ""
 
     Private Sub fChooseSharePointList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         txtSiteURL.Text = SelectedSiteURL
         If blnSelectSettingsList Or blnManagerMode Then
@@ -43,7 +43,7 @@ Public Class fChooseSharePointList
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fChooseSharePointList.Load")
     End Sub
 
@@ -90,7 +90,7 @@ L0:
         Dim objList As XmlNode
         Dim lvItem As ListViewItem
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         lvLists.Items.Clear()
         strListsSiteURL = ""
@@ -123,7 +123,7 @@ L0:
         lblWarning.Text = "Select a list and click 'OK'."
 
         Exit Sub
-L0:
+ErrorHandler:
         Me.Cursor = Cursors.Default
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fChooseSharePointList.LoadLists")
     End Sub
@@ -134,7 +134,7 @@ L0:
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim objSP As cSharePointConnection
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If blnSelectSettingsList Or blnManagerMode Then
             objSP = fncConnectedSite()
@@ -156,7 +156,7 @@ L0:
         Me.Close()
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fChooseSharePointList.cmdOK_Click")
     End Sub
 

@@ -22,7 +22,7 @@ Public Class fCommonMappings
 
     Private objFolder As Outlook.MAPIFolder
     Private Sub ResetGrids()
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim intRowCounter As Integer
         Dim obj As Object
         ' Clears only column 3, keeping the Outlook field and data type columns.
@@ -34,7 +34,7 @@ Public Class fCommonMappings
             End With
         Next
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, System.Reflection.MethodInfo.GetCurrentMethod.Name)
     End Sub
     ''' <summary>
@@ -79,7 +79,7 @@ L0:
         End If
 
         'get all the fields from the list
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         dicTemp = objSharePoint.GetListFields(strListRef, True)
 
 
@@ -123,7 +123,7 @@ L0:
 
         Exit Function
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, System.Reflection.MethodInfo.GetCurrentMethod.Name)
         Exit Function
 
@@ -140,7 +140,7 @@ L0:
         Dim objDataType As Object
         Dim objOutlookField As Object
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objListFields Is Nothing Then Exit Sub
 
@@ -181,7 +181,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, System.Reflection.MethodInfo.GetCurrentMethod.Name)
         Exit Sub
     End Sub
@@ -206,7 +206,7 @@ L0:
         Dim objOutlookName As Object
 
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         For Each objMap In objMappings.dicList.Values
 
@@ -226,7 +226,7 @@ L0:
 
         Next
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, System.Reflection.MethodInfo.GetCurrentMethod.Name)
         Exit Sub
     End Sub
@@ -239,7 +239,7 @@ L0:
     Private Sub subSetupGrid()
         'set up the basic specreadsheet
         Dim strOutlookField As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         strOutlookField = "Outlook Field"
         Me.Text = "Team Settings : Fields Mapping"
@@ -259,7 +259,7 @@ L0:
         End With
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fMain.subSetupGrid")
     End Sub
     ''' <summary>
@@ -268,7 +268,7 @@ L0:
     ''' </summary>
     Public Sub LockCells(ByVal Col As Long, ByVal col2 As Long, ByVal Row As Long, ByVal row2 As Long, ByVal celllock As Boolean)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         FPS.Col = Col
         FPS.Col2 = col2
@@ -278,7 +278,7 @@ L0:
         FPS.Lock = celllock
         FPS.BlockMode = False
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmFields.LockCells")
     End Sub
 
@@ -333,7 +333,7 @@ L0:
             strListRef = strListName
         End If
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objSharePoint Is Nothing = False Then
 
@@ -368,7 +368,7 @@ L0:
         objAttrib = Nothing
 
         Exit Function
-L0:
+ErrorHandler:
         ' The batch XML is added to the error text to show what was sent.
         Call subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strXML, Err.Number, Erl, "modSharePoint.LoadLookUpSharePointField")
         Exit Function
@@ -388,7 +388,7 @@ L0:
         Dim strDuplicateFields, strUnMappedFields As String
         Dim objCommonList As cConfiguredList
 
-        On Error GoTo L2
+        On Error GoTo ErrorHandler
 
         If Trim(txtPrefix.Text) = "" Then
             lblWarning.Text = "The prefix code is a mandatory field, for tracking purposes. Please provide a unique code of 5 or less characters."
@@ -501,7 +501,7 @@ L0:
 
         Exit Sub
 
-L2:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.cmdSave.Click")
         Exit Sub
 
@@ -515,7 +515,7 @@ L2:
         Dim blnFound As Boolean
         Dim strMissingFields As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         blnFound = True
         strMissingFields = ""
         If objMappings.dicList.ContainsKey("Subject") = False Then
@@ -645,7 +645,7 @@ L2:
 
 
         Return strMissingFields
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mSharePoint.UnMappedFields")
         Exit Function
     End Function
@@ -655,25 +655,25 @@ L0:
     ''' </summary>
     Public Sub SaveConfiguredListsToSharePointSettings(ByVal intFolderMode As enDefaultFolderMode, ByVal CommonConfiguredLists As cConfiguredLists)
         Dim strSettingName As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         strSettingName = "strTPS1"
         objTeamSettings.SaveConfiguredList(strSettingName, CommonConfiguredLists.ToStringValues)
 
         Exit Sub
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.SaveConfiguredListsToSharePointSettings")
         Exit Sub
     End Sub
     Public Sub SaveConfiguredListsToRegistry(ByVal strSiteAndListPath As String, ByVal intFolderMode As enDefaultFolderMode, ByVal CommonConfiguredLists As cConfiguredLists)
         Dim strSettingName As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         strSettingName = "ConfiguredListsMail"
         Call WriteSettingToRegistry("", strSettingName, CommonConfiguredLists.ToStringValues)
 
         Exit Sub
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.SaveConfiguredListsToRegistry")
         Exit Sub
     End Sub
@@ -692,7 +692,7 @@ L0:
         Dim objChoiceDataTypeName As Object
         Dim strSharePointChoiceField As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         For lngRowCnt = 1 To FPS.DataRowCnt
             objSharePointField = Nothing
@@ -725,7 +725,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.AddUpdateChoiceItems")
         Exit Sub
 
@@ -739,7 +739,7 @@ L0:
         Dim blnReturn As Boolean
         Dim blnTestConnect As Boolean
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         blnTestConnect = True
 
         If objSharePoint Is Nothing Then
@@ -757,7 +757,7 @@ L0:
             End If
         End If
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If objSharePoint Is Nothing = False Then
             blnReturn = objSharePoint.UpdateSharePointCaseFieldSchema(strChoiceSPField, strChoiceDisplayName, strDataType)
 
@@ -765,7 +765,7 @@ L0:
 
         Return blnReturn
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "modSharePoint.UpdateSharePointCaseFieldSchemaSP")
         Exit Function
 
@@ -784,7 +784,7 @@ L0:
         Dim objMapOutlook As cMapping
         Dim objMapSharePoint As cMapping
 
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
         strMessage = ""
 
         'Check if the mapped field is a singled text field.
@@ -803,15 +803,15 @@ L0:
                             "You can map multiple Outlook fields to a single SharePoint field having a note data type (eg. description field) only!"
 
                         ' Leaves both loops at once and returns the message.
-                        GoTo L0
+                        GoTo ExitProc
                     End If
 
                 End If
             Next
         Next
-L0:
+ExitProc:
         Return strMessage
-L1:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.DuplicateFields")
         Exit Function
 
@@ -822,7 +822,7 @@ L1:
     ''' </summary>
     Private Sub FPS_ComboSelChange(ByVal sender As System.Object, ByVal e As AxFPUSpreadADO._DSpreadEvents_ComboSelChangeEvent) Handles FPS.ComboSelChange
         'Add successive field to the table
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         Dim objFieldName As Object
         Dim strNewFieldNameAdded As String
@@ -864,12 +864,12 @@ L1:
             End If
 
         End If
-L0:
+ExitProc:
 
         Exit Sub
-L1:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmMapping.FPS_ComboSelChange")
-        Resume L0
+        Resume ExitProc
     End Sub
 
     ''' <summary>
@@ -879,7 +879,7 @@ L1:
     Public Function AddNewFieldToSharePointList(ByVal strFieldName As String, ByVal strDataType As String) As Boolean
         Dim blnReturn As Boolean
         Dim blnTestConnect As Boolean
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         blnTestConnect = True
 
@@ -899,7 +899,7 @@ L1:
             End If
         End If
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objSharePoint Is Nothing = False Then
             blnReturn = objSharePoint.AddSingleField(strFieldName, strDataType)
@@ -907,7 +907,7 @@ L1:
 
         Return blnReturn
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "modSharePoint.AddNewFieldToSharePointList")
         Exit Function
     End Function
@@ -916,7 +916,7 @@ L0:
     ''' </summary>
     Public Sub LoadCommonMappingDialog(ByVal tListURL_temp As String, ByVal tListName_temp As String, ByVal tListGUID_temp As String)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If tListURL_temp <> "" And tListName_temp <> "" Then
             tCaseListSiteURL = tListURL_temp
             tCaseListName = tListName_temp
@@ -962,7 +962,7 @@ L0:
             Err.Clear()
         End If
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "modSharePoint.LoadCommonMappingDialog")
         Exit Sub
     End Sub
@@ -973,7 +973,7 @@ L0:
     ''' </summary>
     Public Function SelectSiteList() As Boolean
         Dim blnReturn As Boolean
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim strListNameExisting As String
         Dim strListURLExisting As String
@@ -1060,7 +1060,7 @@ L0:
 
         Return blnReturn
 
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fSharePointMapping.SelectSiteList")
         Exit Function
     End Function
@@ -1075,7 +1075,7 @@ L0:
     ''' </summary>
     Private Sub cmdClearApp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClearApp.Click
         Dim eb As MsgBoxResult
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If txtSharePointListURL.Text <> "" Then
             eb = MsgBox("Are you sure you want to reset the SharePoint list and the mapping information?", CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question, MsgBoxStyle), "Team Issue Tracker Helper")
@@ -1096,7 +1096,7 @@ L0:
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fSharePointMapping.cmdSharePointListURL_Click")
         Exit Sub
     End Sub
@@ -1159,7 +1159,7 @@ L0:
     ''' and 2 before LoadSPList, because ApplyMappings reads them.
     ''' </summary>
     Public Sub LoadForm()
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim strSiteAndListPathExistConfig As String
 
@@ -1186,7 +1186,7 @@ L0:
 
         ConfigureListSetting_temp = Nothing
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If objFolder Is Nothing = False Then
 
             LoadFields()
@@ -1206,7 +1206,7 @@ L0:
 
         GridResize()
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmFields.LoadForm")
         Exit Sub
     End Sub
@@ -1242,12 +1242,12 @@ L0:
 
         objCurrentItem = Nothing
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         blnHTMLBody = False
 
         intItem = 0
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If Me.objFolder Is Nothing = False Then
 
 
@@ -1264,7 +1264,7 @@ L0:
 
 
 
-            On Error GoTo L0
+            On Error GoTo ErrorHandler
             If objCurrentItem Is Nothing = False Then
                 objItemProperties = objCurrentItem.ItemProperties
                 If objItemProperties Is Nothing = False Then
@@ -1364,7 +1364,7 @@ L0:
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmFields.Form_Load")
         Exit Sub
     End Sub
@@ -1380,7 +1380,7 @@ L0:
 
         Dim lngCount As Long
         Dim objField As Object
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         For lngCount = 1 To FPS.DataRowCnt
             objField = Nothing
@@ -1408,7 +1408,7 @@ L0:
             End If
         Next
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmFields.LoadBackColorForGrid")
         Exit Sub
     End Sub
@@ -1466,14 +1466,14 @@ L0:
 
     End Function
     Public Sub SortCol(ByVal Col As Long)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         With FPS
             .Sort(1, 1, FPS.MaxCols, FPS.DataRowCnt, SortByConstants.SortByRow, Col, 1)
 
         End With
 
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmFields.SortCol")
         Exit Sub
     End Sub
@@ -1486,7 +1486,7 @@ L0:
     Private Sub AddBodyFields(ByRef objOutlookFields As cOutlookFields, Optional ByVal blnHTMLBody As Boolean = False)
         Dim objOutlookField As cOutlookField
         Dim objListSetting As cSingleList
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         'Note: Mobile Phone and Senders Telephone Number fields removed as Telephone Number field is available.
         'Note: Company name field removed as Senders company name is available.
@@ -1657,7 +1657,7 @@ L0:
 
         objOutlookField = Nothing
         Exit Sub
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmFields.AddBodyFields")
         Exit Sub
     End Sub
@@ -1667,7 +1667,7 @@ L0:
     ''' unless they are date/time.
     ''' </summary>
     Private Function IsUnwantedFields(ByVal objItemProperty As Outlook.ItemProperty) As Boolean
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         IsUnwantedFields = True
         If objItemProperty.IsUserProperty = False Then
             If dicSupportFields.ContainsKey(LCase(objItemProperty.Name)) = True Then
@@ -1681,7 +1681,7 @@ L0:
 
 
         Exit Function
-L0:
+ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "frmFields.IsUnwantedFields")
         Exit Function
     End Function

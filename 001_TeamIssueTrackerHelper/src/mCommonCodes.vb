@@ -13,7 +13,7 @@ Public Module mCommonCodes
 	
 	Public Sub ReadCredential(ByVal strSiteAndListPath As String)
 
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 
 		Dim strListRegistryKey As String
 
@@ -29,13 +29,13 @@ Public Module mCommonCodes
 
 		Exit Sub
 
-L0:
+ErrorHandler:
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ReadCredential")
 
 	End Sub
 	Public Sub SaveCredential(ByVal ListSiteURL As String)
 
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 
 		Dim strListRegistryKey As String
 		strListRegistryKey = GetRootSiteURL(ListSiteURL)
@@ -46,7 +46,7 @@ L0:
 
 		Exit Sub
 
-L0:
+ErrorHandler:
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SaveCredential")
 
 	End Sub
@@ -125,7 +125,7 @@ L0:
 		
 		Err.Clear()
 		Exit Sub
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "WriteSettingToRegistry")
 	End Sub
 	Public Function ReadSettingFromRegistry(ByVal strSection As String, ByVal strFieldName As String, Optional ByVal byDefaultVal As String = "") As String
@@ -154,7 +154,7 @@ L0:
 		Err.Clear()
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ReadSettingFromRegistry")
 		
 		ReadSettingFromRegistry = strValue
@@ -228,7 +228,7 @@ L0:
 		
 		Dim strExeName As String
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		' The informer executable is expected next to this assembly. The trailing slash is cleared
 		' to avoid a doubled separator.
@@ -241,7 +241,7 @@ L0:
 		End If
 		
 		Exit Sub
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "LaunchDPSInformer")
 	End Sub
 	Public Sub subSendMessage(ByVal intMode As Integer)
@@ -264,7 +264,7 @@ L0:
 		
 		strUpdatedBody = ""
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		strHTMLBody = objSafeItem.HTMLBody
 		
@@ -307,7 +307,7 @@ L0:
 		
 		Exit Function
 		
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "CaseData.GetCaseBodyOptimizedForSharePoint")
 		
 		GetCaseBodyOptimizedForSharePoint = strHTMLBody
@@ -319,7 +319,7 @@ L0:
 		Dim lngLocation As Long
 		Dim strTmp As String
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		' The search runs on an upper-cased copy so the tag matches in any case. The cut is taken
 		' from the original so its case is kept.
@@ -338,7 +338,7 @@ L0:
 		fncGetFilteredBodyForSP = strTmp
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "EmailConversation.fncGetFilteredBodyForSP")
 		
 	End Function
@@ -346,7 +346,7 @@ L0:
 		
 		Dim objOutFolder As Outlook.MAPIFolder
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		' ounCurrNameSpace is checked again after the call, since it may still be Nothing. In that
 		' case, or when the lookup fails, the function returns Nothing.
@@ -366,7 +366,7 @@ L0:
 		objOutFolder = Nothing
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "GetOutlookItemFromStoreIDEntryID")
 		
 	End Function
@@ -390,7 +390,7 @@ L0:
 	
 	Public Function SyncTeamSettingsFromSharePointList() As Boolean
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Call showProgressDialog()
 		
@@ -410,14 +410,14 @@ L0:
 		Call EndProgressDialog()
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "App.SyncTeamSettingsFromSharePointList")
 		Call EndProgressDialog()
 	End Function
 	
 	Public Sub showProgressDialog()
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		' No dialog is shown before objMySettings exists, or when HideProgressBar is non-zero. An
 		' existing dialog is reused.
@@ -433,7 +433,7 @@ L0:
 		End If
 		
 		Exit Sub
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "App.showProgressDialog")
 	End Sub
 	
@@ -468,7 +468,7 @@ L0:
 	End Sub
 	Public Function SaveResponseFlagToOutlookItem(ByRef objCaseItem As Object, ByVal strID As String, ByVal blnNewIssue As Boolean, Optional ByVal blnOpenInBrowser As Boolean = False) As Boolean
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		SaveResponseFlagToOutlookItem = True
 		
@@ -523,7 +523,7 @@ L0:
 			Err.Clear()
 		End If
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		' Attachments are removed only when both settings are on.
 		If objClientSettings.intRetainAttachmentsInSharePoint Then
@@ -577,7 +577,7 @@ L0:
 		Err.Clear()
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SaveResponseFlagToOutlookItem")
 		SaveResponseFlagToOutlookItem = False
 		
@@ -663,7 +663,7 @@ L0:
 		Dim ContentId As String
 		Dim intIndex As Integer
 		
-		On Error GoTo L2
+		On Error GoTo ErrorHandler
 		
 		If ouiSource Is Nothing Then
 			Exit Sub
@@ -677,7 +677,7 @@ L0:
 			Exit Sub
 		End If
 		
-		On Error GoTo L2
+		On Error GoTo ErrorHandler
 		
 		If collAttachments.Count > 0 Then
 			' A deleted attachment moves the later ones down, so the collection is walked from its end.
@@ -701,14 +701,14 @@ L0:
 		collAttachments = Nothing
 		
 		Exit Sub
-L2: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "RemoveAllAttachmentsFromOutlookItem")
 		
 	End Sub
 	
 	Public Function UpdateResponseFlagToOutlookItem(ByRef objCaseItem As Object, ByVal strID As String) As Boolean
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strFlagText As String
 		Dim strStart As String
@@ -764,7 +764,7 @@ L2:
 		End If
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "UpdateResponseFlagToOutlookItem")
 		UpdateResponseFlagToOutlookItem = False
 		
@@ -772,7 +772,7 @@ L0:
 	
 	Public Function GetTicketURLToEmbedToMail(ByVal TicketID As String, ByVal strSiteUrL As String, ByVal strListName As String) As String
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strOut As String
 		Dim strInput As String
@@ -788,13 +788,13 @@ L0:
 		GetTicketURLToEmbedToMail = strOut
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "EmailManager.GetTicketURLToEmbedToMail")
 	End Function
 	
 	Public Sub GetCaseOutlookEmbedURL(ByVal CaseID As String, ByRef objOutlookItem As Object, Optional ByVal strExistingItemSiteURL As String = "", Optional ByVal strExistingPublishedIDDislay As String = "", Optional ByVal blnOpenInBrowser As Boolean = False)
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strPublishedURL As String
 		Dim strHTMLBody As String
@@ -822,7 +822,7 @@ L0:
 				Err.Clear()
 			End If
 			
-			On Error GoTo L0
+			On Error GoTo ErrorHandler
 			
 			If objClientSettings.intEmbedSharePointURLToOutlook Then
 				
@@ -894,13 +894,13 @@ L0:
 		End If
 		
 		Exit Sub
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "EmailManager.GetCaseOutlookEmbedURL")
 		
 	End Sub
 	Public Sub EmptySharePointURLFromOutlookItem(ByRef objOutlookItem As Object)
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strOriginalSiteURL As String
 		Dim strListName As String
@@ -954,11 +954,11 @@ L0:
 		End If
 		
 		Exit Sub
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "EmailManager.EmptySharePointURLFromOutlookItem")
 	End Sub
 	Public Function GetEmbeddedURLFormatValue(ByVal strPublishedURL As String, ByVal strID As String, ByVal blnHTML As Boolean) As String
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		Dim strTemp As String
 		If blnHTML Then
 			strTemp = "&nbsp;&nbsp;&nbsp;<a href=""" & strPublishedURL & """><b><font size=""1"" face=""Tahoma"">SharePoint Ticket: #" & strID & "</font></b></a>"
@@ -967,20 +967,20 @@ L0:
 			GetEmbeddedURLFormatValue = "SharePoint Ticket: " & strPublishedURL
 		End If
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Main.GetEmbeddedURLFormatValue")
 	End Function
 	Public Function GetTicketURLForNotificationEmail(ByVal strPublishedURL As String, ByVal strID As String) As String
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		GetTicketURLForNotificationEmail = "<a href=""" & strPublishedURL & """><b>SharePoint Ticket: #" & strID & "</b></a>"
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Main.GetTicketURLForNotificationEmail")
 	End Function
 	
 	Public Function GetPublishedURLFromOutlookItem(ByVal ObjItem As Object) As String
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strText As String
 		Dim strSiteURL As String
@@ -1002,12 +1002,12 @@ L0:
 		GetPublishedURLFromOutlookItem = strText
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mMain.GetConfiguredKeyFromPublishedItem")
 	End Function
 	Public Function GetEmbeddedURL_ID(ByVal strID As String) As String
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strTemp As String
 		
@@ -1020,7 +1020,7 @@ L0:
 		GetEmbeddedURL_ID = strTemp
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Main.GetEmbeddedURL_ID")
 	End Function
 	
@@ -1028,7 +1028,7 @@ L0:
 		
 		Dim dtmDate As Date
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		' String types map DBNull to "", and numeric types map DBNull or non-numeric input to 0.
 		' Dates map DBNull or a non-date to dtmDate, which is never assigned and so keeps Date's
@@ -1064,14 +1064,14 @@ L0:
 		End Select
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "DB.NullSafeValue")
 		
 	End Function
 	
 	Public Function EncodeValue(ByVal strValue As Object) As String
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strEncoded As String
 		
@@ -1086,13 +1086,13 @@ L0:
 		EncodeValue = strEncoded
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Global.EncodeValue")
 	End Function
 	
 	Public Function DecodeValue(ByVal strValue As Object) As String
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim strDecoded As String
 		
@@ -1105,13 +1105,13 @@ L0:
 		DecodeValue = strDecoded
 		
 		Exit Function
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Global.DecodeValue")
 	End Function
 	
 	Private Sub MoveProcessedItemToFolder(ByRef ouiItem As Object)
 		
-		On Error GoTo L1
+		On Error GoTo ErrorHandler
 		
 		Dim oufNewFolder As Outlook.MAPIFolder
 		Dim strTargetFolder As String
@@ -1139,19 +1139,19 @@ L0:
 			
 		End If
 		
-L0: 
+ExitProc: 
 		oufNewFolder = Nothing
 		
 		Exit Sub
-L1: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MoveProcessedItemToFolder")
-		Resume L0
+		Resume ExitProc
 		
 	End Sub
 	
 	Private Sub MoveProcessedItemToSubfolder(ByRef oufFolder As Outlook.MAPIFolder, ByRef ouiItem As Object)
 		
-		On Error GoTo L0
+		On Error GoTo ErrorHandler
 		
 		Dim oufNewFolder As Outlook.MAPIFolder
 		Dim oufSubFolder As Outlook.MAPIFolder
@@ -1180,7 +1180,7 @@ L1:
 		oufNewFolder = Nothing
 		
 		Exit Sub
-L0: 
+ErrorHandler: 
 		subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MoveProcessedItemToSubfolder")
 		
 	End Sub

@@ -18,7 +18,7 @@ Public Module mEncrypt
     End Function
 
     Public Function fncEncrypt(ByVal strText As String) As String
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim objAes As Aes
         Dim bytText() As Byte
 
@@ -29,12 +29,12 @@ Public Module mEncrypt
 50:     bytText = Encoding.UTF8.GetBytes(strText)
 60:     fncEncrypt = Convert.ToBase64String(objAes.IV.Concat(objAes.CreateEncryptor().TransformFinalBlock(bytText, 0, bytText.Length)).ToArray())
         Exit Function
-L0:
+ErrorHandler:
 70:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mEncrypt.fncEncrypt")
     End Function
 
     Public Function fncDecrypt(ByVal strText As String) As String
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim objAes As Aes
         Dim bytData() As Byte
 
@@ -46,7 +46,7 @@ L0:
 60:     objAes.IV = bytData.Take(16).ToArray()
 70:     fncDecrypt = Encoding.UTF8.GetString(objAes.CreateDecryptor().TransformFinalBlock(bytData, 16, bytData.Length - 16))
         Exit Function
-L0:
+ErrorHandler:
 80:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mEncrypt.fncDecrypt")
     End Function
 

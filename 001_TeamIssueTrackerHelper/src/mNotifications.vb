@@ -37,7 +37,7 @@ Public Module mNotifications
     ''' Bodies come from embedded resources and subjects from the constants above.
     ''' </summary>
     Public Sub subLoadDefaultTemplates(ByRef MessageTemplates As cMessageTemplates)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         With MessageTemplates
             If Trim(.GetValue(NOTIFY_CALLER_ON_NEW_TICKET)) = "" Then .SetValue(NOTIFY_CALLER_ON_NEW_TICKET, ExtractResourceTextContent("NOTIFY_CALLER_ON_NEW_TICKET.TXT"))
@@ -54,13 +54,13 @@ Public Module mNotifications
         End With
 
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.LoadDefaultTemplates")
     End Sub
 
     Public Function ExtractResourceTextContent(ByVal strRescID As String) As String
         Dim strResult As String = ""
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' Matching uses UCase, so the ID is case-insensitive. An unknown ID returns "".
         Select Case UCase(strRescID)
@@ -76,7 +76,7 @@ L0:
 
         ExtractResourceTextContent = strResult
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Global.ExtractResourceTextContent")
     End Function
 
@@ -87,7 +87,7 @@ L0:
     ''' </summary>
     Private Function GetEmailTemplate(ByVal intNotificationName As enNotification) As String
         Dim strResult As String = ""
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Select Case intNotificationName
             Case enNotification.NotifyCallerOnNewTicket
@@ -102,7 +102,7 @@ L0:
 
         GetEmailTemplate = strResult
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.GetEmailTemplate")
     End Function
 
@@ -112,7 +112,7 @@ L0:
     ''' </summary>
     Private Function GetEmailNotificationSubject(ByVal intNotificationName As enNotification) As String
         Dim strResult As String = ""
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Select Case intNotificationName
             Case enNotification.NotifyCallerOnNewTicket
@@ -127,13 +127,13 @@ L0:
 
         GetEmailNotificationSubject = strResult
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.GetEmailNotificationSubject")
     End Function
 
 
     Public Sub EmailNotificationManager(ByVal intNotificationName As enNotification, ByVal objData As Object, ByVal TicketID As String, Optional ByVal blnInstant As Boolean = True)
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         Dim oEmailItem As Outlook.MailItem, objMessage
         Dim strTemplate As String
@@ -145,7 +145,7 @@ L0:
 
         ' objData is late-bound, so it must expose ReplacePlaceHolderVariables. For the caller
         ' notification it must also expose dicList with a "SenderEmailAddress" key. A missing
-        ' member only shows up at run time and goes to L1.
+        ' member only shows up at run time and goes to ErrorHandler.
         strTemplate = objData.ReplacePlaceHolderVariables(strTemplate, TicketID)
         strSubject = objData.ReplacePlaceHolderVariables(strSubject, TicketID)
 
@@ -165,7 +165,7 @@ L0:
         ' No recipient means nothing is created and no error is raised.
         If strSenderEmail = "" Then Exit Sub
         ' From here failures in creating or filling the Outlook item are skipped instead of
-        ' reaching L1, which is why the item is checked for Nothing next. L1 handling comes back
+        ' reaching ErrorHandler, which is why the item is checked for Nothing next. The handler comes back
         ' only for the send block further down.
         On Error Resume Next
 
@@ -216,14 +216,14 @@ L0:
                             ' A failed send clears the error and leaves the sub at once. In that
                             ' case neither DeliverNow nor the plain Outlook send runs, and the
                             ' saved item stays unsent. The Exit Sub also bypasses the clean-up at
-                            ' L0.
+                            ' ExitProc.
                             On Error Resume Next
                             .Send()
                             If Err.Number <> 0 Then
                                 Err.Clear()
                                 Exit Sub
                             End If
-                            On Error GoTo L1
+                            On Error GoTo ErrorHandler
 
                         End With
                         ' Runs only after the wrapped send succeeded, to push the queued message
@@ -237,19 +237,19 @@ L0:
                 End If
             End If
         End If
-' Reached both on normal completion and through Resume L0 after an error, so the Outlook
+' Reached both on normal completion and through Resume ExitProc after an error, so the Outlook
 ' references are always dropped here.
-L0:
+ExitProc:
         objMessage = Nothing
         oEmailItem = Nothing
         Exit Sub
-L1:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.EmailNotificationManager")
-        Resume L0
+        Resume ExitProc
     End Sub
 
     Public Sub SendEmailNotificationToCallerWhenTicketAlloted(ByVal TicketID As String, ByVal objData As Object)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' Sends only when the option is on and the body template is not blank. A blank subject
         ' does not stop the send.
@@ -260,13 +260,13 @@ L1:
             End If
         End If
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationToCallerWhenTicketAlloted")
     End Sub
 
 
     Public Sub SendEmailNotificationOnTicketAssignment(ByVal TicketID As String, ByVal objData As Object)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objClientSettings.intNotifyTechnicianWhenAssigned <> 0 Then
             If Trim(objClientSettings.MessageTemplates.GetValue(NOTIFY_TECHNICIAN_ON_TICKET_ASSIGNMENT)) <> "" Then
@@ -274,14 +274,14 @@ L0:
             End If
         End If
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationOnTicketAssignment")
     End Sub
 
 
 
     Public Sub SendEmailNotificationOnReplyReceived(ByVal TicketID As String)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objClientSettings.intNotifyTechnicianReplyReceived <> 0 Then
             If Trim(objClientSettings.MessageTemplates.GetValue(NOTIFY_TECHNICIAN_ON_REPLY_RECEIVED)) <> "" Then
@@ -295,13 +295,13 @@ L0:
             End If
         End If
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationOnReplyReceived")
     End Sub
 
 
     Public Sub SendEmailNotificationToUsersOnNewTicket(ByVal TicketID As String, ByVal objData As Object)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objClientSettings.intNotifyTheseUsersOnNewTicket <> 0 Then
 
@@ -310,7 +310,7 @@ L0:
             End If
         End If
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationToUsersOnNewTicket")
     End Sub
 
@@ -318,9 +318,9 @@ L0:
     ''' Duplicate On Error lines have the same effect as one.
     ''' </summary>
     Public Function GetSnippedNotificationString(ByVal OutputOption As enNotification) As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim strResult As String
         Select Case OutputOption
@@ -338,7 +338,7 @@ L0:
         GetSnippedNotificationString = strResult
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.GetSnippedNotificationString")
     End Function
 

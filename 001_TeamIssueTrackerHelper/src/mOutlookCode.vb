@@ -30,7 +30,7 @@ Public Module mOutlookCode
     ''' </summary>
     Public Sub subGetRootCurrent(ByVal olFolder As Outlook.OlDefaultFolders)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If oua Is Nothing Then oua = New Outlook.Application
 
@@ -40,7 +40,7 @@ Public Module mOutlookCode
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mOutlookCode.subGetRootCurrent")
     End Sub
 
@@ -58,7 +58,7 @@ L0:
     ''' </summary>
     Public Function funcFolderFromPath(ByVal strPath As String, ByVal blnCreate As Boolean) As Outlook.MAPIFolder
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim oufFolder As Outlook.MAPIFolder = Nothing
         Dim oufSubFolder As Outlook.MAPIFolder
@@ -102,14 +102,14 @@ L0:
         funcFolderFromPath = oufFolder
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mOutlookCode.funcFolderFromPath")
     End Function
 
     ''' <summary>The value of the item's user field strField, or "" when the item has no such field.</summary>
     Public Function GetFieldValueFromItem(ByVal objItem As Object, ByVal strField As String, ByVal intDataType As VariantType) As Object
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim oupProperty As Object
 
@@ -121,7 +121,7 @@ L0:
         End If
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mOutlookCode.GetFieldValueFromItem")
     End Function
 
@@ -131,7 +131,7 @@ L0:
     ''' </summary>
     Public Sub subSetUserDefinedFieldValue(ByVal objItem As Object, ByVal strField As String, ByVal varValue As Object, ByVal intDataType As VariantType, ByVal blnAdd As Boolean, ByVal blnAddToFolder As Boolean)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim oupProperty As Object
         Dim intPropertyType As Outlook.OlUserPropertyType
@@ -157,7 +157,7 @@ L0:
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mOutlookCode.subSetUserDefinedFieldValue")
     End Sub
 
@@ -167,7 +167,7 @@ L0:
     ''' </summary>
     Public Function GetSafeBodyFromOutlookItem(ByVal objItem As Object, ByVal blnPlainText As Boolean) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim objSafeItem As Object
 
@@ -183,7 +183,7 @@ L0:
         objSafeItem = Nothing
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mOutlookCode.GetSafeBodyFromOutlookItem")
     End Function
 
@@ -193,7 +193,7 @@ L0:
     ''' </summary>
     Public Function GetSafeBodyFromOutlookItemForSharePointUpdate(ByVal objItem As Object, ByVal strCaseID As String) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim objSafeItem As Object
 
@@ -208,14 +208,14 @@ L0:
         objSafeItem = Nothing
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mOutlookCode.GetSafeBodyFromOutlookItemForSharePointUpdate")
     End Function
 
     ''' <summary>The sender's name (blnRecipient False) or the recipients' names (True).</summary>
     Public Function GetSenderNameFromMailItem(ByVal objItem As Object, ByVal blnRecipient As Boolean) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If blnRecipient Then
             ' Post items have no recipients, so they give "".
@@ -227,7 +227,7 @@ L0:
         End If
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mOutlookCode.GetSenderNameFromMailItem")
     End Function
 

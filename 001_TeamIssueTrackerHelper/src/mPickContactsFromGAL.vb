@@ -11,7 +11,7 @@ Public Module mPickContactsFromGAL
     ''' </summary>
     Public Function GetUsersFromGAL(ByVal blnSingle As Boolean) As Object
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim ousDialog As Outlook.SelectNamesDialog
         Dim ourRecipient As Outlook.Recipient
@@ -47,7 +47,7 @@ Public Module mPickContactsFromGAL
         ousDialog = Nothing
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mPickContactsFromGAL.GetUsersFromGAL")
     End Function
 

@@ -10,7 +10,7 @@ Public Module mRedemption
     ''' <summary>True when Redemption's MAPIUtils is at hand in objRedemption.</summary>
     Public Function funcStartRedemption() As Boolean
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objRedemption Is Nothing Then
             objRedemption = fncCreateObject("Redemption.MAPIUtils")
@@ -19,7 +19,7 @@ Public Module mRedemption
         funcStartRedemption = Not objRedemption Is Nothing
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mRedemption.funcStartRedemption")
     End Function
 
@@ -40,7 +40,7 @@ L0:
     ''' <summary>Redemption's safe item wrapping objItem, or Nothing when Redemption is missing.</summary>
     Public Function GetSafeObject(ByVal objItem As Object) As Object
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim objSafeItem As Object
 
@@ -53,7 +53,7 @@ L0:
         GetSafeObject = objSafeItem
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mRedemption.GetSafeObject")
     End Function
 

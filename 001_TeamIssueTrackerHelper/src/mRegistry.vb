@@ -9,14 +9,14 @@ Public Module mRegistry
     ''' Creates the subkey when missing and writes the value as a string (Nothing as "").
     ''' </summary>
     Public Sub WriteToRegistry(ByVal enHive As RegistryHive, ByVal strSubKey As String, ByVal strValueName As String, ByVal strValue As String)
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim objKey As RegistryKey
 
 20:     objKey = RegistryKey.OpenBaseKey(enHive, RegistryView.Default).CreateSubKey(strSubKey)
 30:     objKey.SetValue(strValueName, strValue & "")
 40:     objKey.Close()
         Exit Sub
-L0:
+ErrorHandler:
 50:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mRegistry.WriteToRegistry")
     End Sub
 
@@ -24,7 +24,7 @@ L0:
     ''' Returns strDefault when the subkey or the value is missing, or the key cannot be read.
     ''' </summary>
     Public Function ReadFromRegistry(ByVal enHive As RegistryHive, ByVal strSubKey As String, ByVal strValueName As String, ByVal strDefault As String) As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim objKey As RegistryKey
 
         ReadFromRegistry = strDefault
@@ -32,7 +32,7 @@ L0:
         If objKey Is Nothing Then Exit Function
         ReadFromRegistry = CStr(objKey.GetValue(strValueName, strDefault))
         objKey.Close()
-L0:
+ErrorHandler:
     End Function
 
     ''' <summary>
@@ -40,11 +40,11 @@ L0:
     ''' when it cannot be deleted.
     ''' </summary>
     Public Function DeleteKey(ByVal enHive As RegistryHive, ByVal strSubKey As String) As Boolean
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         RegistryKey.OpenBaseKey(enHive, RegistryView.Default).DeleteSubKeyTree(strSubKey, False)
         DeleteKey = True
-L0:
+ErrorHandler:
     End Function
 
 End Module

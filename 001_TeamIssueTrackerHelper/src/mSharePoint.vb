@@ -52,7 +52,7 @@ Public Module mSharePoint
     Public Function GetSharePointFieldName(ByVal strOutlookFieldName As String) As String
 10:     Dim strCorrespondingSPName As String = ""
 
-20:     On Error GoTo L0
+20:     On Error GoTo ErrorHandler
 30:     If objSelectedConfigureList IsNot Nothing Then
 40:         strCorrespondingSPName = objSelectedConfigureList.Mappings.GetSharePointField(strOutlookFieldName)
         Else
@@ -60,7 +60,7 @@ Public Module mSharePoint
         End If
 70:     GetSharePointFieldName = strCorrespondingSPName
 80:     Exit Function
-L0:
+ErrorHandler:
 90:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "GetSharePointFieldName")
     End Function
 
@@ -76,7 +76,7 @@ L0:
     ''' </summary>
     Public Function GetListViewURLRelative(ByVal strRawUrl As String) As String
 
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim strString As String = ""
         Dim iStarted As Integer
 
@@ -98,7 +98,7 @@ L0:
         GetListViewURLRelative = LCase(strString)
 
         Exit Function
-L0:
+ErrorHandler:
 
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "modSharePoint.GetListViewURLRelative")
     End Function
@@ -160,7 +160,7 @@ L0:
 30:     Dim aString As String
 40:     Dim blnAllowOwnValue As Boolean = False
 
-50:     On Error GoTo L0
+50:     On Error GoTo ErrorHandler
 60:     If GetSharePointFieldName("ProblemCategory") = strName Then
 70:         If objTeamSettings.intAllowOwnProblemCategoryTypeValue Then
 80:             blnAllowOwnValue = True
@@ -201,7 +201,7 @@ L0:
 270:    ChoicesValuesSP = Replace(strString, "*", """")
 
         Exit Function
-L0:
+ErrorHandler:
 290:    subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mSharePoint.ChoicesValuesSP")
     End Function
 
@@ -213,7 +213,7 @@ L0:
 
 10:     Dim strBuilder As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
 20:     strBuilder = "<Method ID=*1*>"
 30:     strBuilder = strBuilder & "<Field Type=*Note* Name=*" & strName & "* DisplayName=*" & strDisplayName & "* RichText=*TRUE* RichTextMode=*FullHtml* NumLines=*10* Required=*FALSE* FromBaseType=*TRUE* />"
@@ -221,7 +221,7 @@ L0:
 
 50:     NoteFieldRTF = Replace(strBuilder, "*", """")
         Exit Function
-L0:
+ErrorHandler:
 60:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mSharePoint.NoteFieldRTF")
     End Function
 
@@ -234,7 +234,7 @@ L0:
 10:     Dim strString As String
 20:     Dim strLookupField As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
 30:     strString = "<Method ID=*1*>"
 40:     strLookupField = GetSharePointFieldName("Subject")
@@ -243,7 +243,7 @@ L0:
 60:     strString = strString & "</Method>"
 70:     LookUpFieldMultipleValues = Replace(strString, "*", """")
         Exit Function
-L0:
+ErrorHandler:
 80:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mSharePoint.LookUpFieldMultipleValues")
     End Function
 
@@ -266,7 +266,7 @@ L0:
         End If
 
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
 30:     strString = "<Method ID=*" & ID & "*>"
 
@@ -294,7 +294,7 @@ L0:
 
 150:    NewFieldSP = strString
         Exit Function
-L0:
+ErrorHandler:
 160:    subGlobalErrorHandler(Err.Description, Err.Number, Erl, "mSharePoint.NewFieldSP")
 
     End Function
@@ -309,7 +309,7 @@ L0:
     ''' </summary>
     Public Function FileToByte(ByVal fname As String) As Byte()
 
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
         Dim thefileinfo As System.IO.FileInfo = New System.IO.FileInfo(fname)
         Dim sizeofthefile As Long = thefileinfo.Length
         Dim thefile As FileStream = New FileStream(fname, FileMode.Open, FileAccess.Read)
@@ -320,7 +320,7 @@ L0:
 30:     reader.Close()
 40:     thefile.Close()
         Exit Function
-L0:
+ErrorHandler:
 60:     MsgBox("File error: " & Err.Description)
     End Function
 
@@ -399,7 +399,7 @@ L0:
     ''' must run before ConnectLists.
     ''' </summary>
     Public Sub AssignSharePointPathAndName(ByVal objSharePoint As cSharePointConnection)
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     With objSharePoint
 30:         .ServerPath = objSelectedConfigureList.ListSiteURL
@@ -407,7 +407,7 @@ L0:
 50:         .ListGUID = objSelectedConfigureList.ListGUID
         End With
         Exit Sub
-L0:
+ErrorHandler:
 60:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Mappings.AssignSharePointPathAndName")
     End Sub
 
@@ -427,7 +427,7 @@ L0:
                                          Optional ByVal dicAttachments As Dictionary(Of String, cNameValuePair) = Nothing, _
                                          Optional ByVal objResolvedDateNamePair As cNameValuePair = Nothing) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' Checked before connecting, so a missing body opens no connection.
         If objBodyNamePair Is Nothing Then Exit Function
@@ -478,7 +478,7 @@ L0:
 
 90:     strPlainTextField = objBodyNamePair.FieldValue
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
 100:    If Not (objSharePoint Is Nothing) Then
 
@@ -529,7 +529,7 @@ L0:
 310:    objResponse = Nothing
 320:    aAttribute = Nothing
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strString, Err.Number, Erl, "modSharePoint.UpdateCaseBodyInSharePoint")
 
     End Function
@@ -587,7 +587,7 @@ L0:
             Exit Function
         End If
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objSharePoint IsNot Nothing Then
 
@@ -630,7 +630,7 @@ L0:
 10:     objResponse = Nothing
 20:     aAttribute = Nothing
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strString, Err.Number, Erl, "modSharePoint.DeleteItemFromSharePoint")
 
     End Function
@@ -698,7 +698,7 @@ L0:
             Exit Function
         End If
 
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         If Not (objSharePoint Is Nothing) Then
 
@@ -745,7 +745,7 @@ L0:
                                     Exit Function
                                 End If
                                 'Pick up the header and description of the first result
-                                On Error GoTo L1
+                                On Error GoTo ErrorHandler
 280:                            For Each aAttribute In objResponse.FirstChild.ChildNodes(2).Attributes
 290:                                If aAttribute.Name = "ows_ID" Then
 300:                                    strResult = aAttribute.Value
@@ -792,7 +792,7 @@ L0:
 550:        PerformSharePointOperation = strResult
             ' Attachments go to the ID the service returned, using the final mode, which may be
             ' "New" after a fall back.
-            On Error GoTo L1
+            On Error GoTo ErrorHandler
 560:        If strResult <> "" Then
 570:            AttachFilesToSharePointItem(iOperationMode, strConnectedListView, strResult, dictAttachments)
             End If
@@ -801,7 +801,7 @@ L0:
 580:    objResponse = Nothing
 590:    aAttribute = Nothing
         Exit Function
-L1:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strString, Err.Number, Erl, "modSharePoint.PerformSharePointOperation")
 
     End Function
@@ -824,7 +824,7 @@ L1:
         '*         strID - reference for the source
         '*
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' Other modes, including "New" after an Update fall back, skip this check and upload every
         ' file.
@@ -869,7 +869,7 @@ L1:
 
         End If
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
 140:    If dictAttachments.Count > 0 Then
 
@@ -897,7 +897,7 @@ L1:
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
 270:    subGlobalErrorHandler(Err.Description, Err.Number, Erl, "modSharePoint.AttachFilesToSharePointItem")
 
     End Sub
@@ -983,7 +983,7 @@ L0:
 60:     My.Computer.FileSystem.CreateDirectory(strTempCreatedDirectory)
 65:     Err.Clear()
 
-70:     On Error GoTo L0
+70:     On Error GoTo ErrorHandler
 75:     If objOUIAttachmentsCollection.Count > 0 Then
 
 80:         For Each objEachItem In objOUIAttachmentsCollection
@@ -1031,7 +1031,7 @@ L0:
 160:                objEachItem.SaveAsFile(strOSFilePath)
 
 165:                Err.Clear()
-170:                On Error GoTo L0
+170:                On Error GoTo ErrorHandler
 
 175:                If My.Computer.FileSystem.FileExists(strOSFilePath) Then
 
@@ -1091,7 +1091,7 @@ L0:
 287:    objOUIAttachmentsCollection = Nothing
 
         Exit Function
-L0:
+ErrorHandler:
 290:    subGlobalErrorHandler(Err.Description, Err.Number, Erl, "CopyAttachmentsToTicket")
 
     End Function
@@ -1134,11 +1134,11 @@ L0:
     ''' Same result as GetValidWindowsFileName; after an error it returns Nothing.
     ''' </summary>
     Public Function TransformToValidFileName(ByVal strRawName As String) As String
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     TransformToValidFileName = GetValidWindowsFileName(strRawName)
         Exit Function
-L0:
+ErrorHandler:
 30:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TransformToValidFileName")
     End Function
 
@@ -1178,7 +1178,7 @@ L0:
     Public Function ContainsEmbeddedImage(ByVal dicAttachments As Dictionary(Of String, cNameValuePair)) As Boolean
         'Determine if outlook item contains EMBEDDED IMAGE or not
         '//// See if attachment has content ID. If it has then it is EMBEDDED (since OL 2007)
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
         Dim eItem As cNameValuePair
 
@@ -1191,7 +1191,7 @@ L0:
         Next
 
         Exit Function
-L0:
+ErrorHandler:
 70:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "CaseData.ContainsEmbeddedImage")
     End Function
 
@@ -1218,7 +1218,7 @@ L0:
     ''' </summary>
     Public Function GetIssueBodyFromSharepointItem(ByVal strID As String) As String
 
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 50:     objSharePoint = New cSharePointConnection
 
@@ -1291,7 +1291,7 @@ L0:
 390:    GetIssueBodyFromSharepointItem = hResult
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "GetIssueBodyFromSharepointItem")
 
     End Function
@@ -1307,7 +1307,7 @@ L0:
     Public Function populateFieldsToChoiceFieldSP(ByVal tCaseListSiteURL As String, ByVal tCaseListName As String, ByVal tCaseListGUID As String, _
                                                   ByVal strChoiceSPField As String, ByVal strChoiceDisplayName As String, ByVal VarList As Object) As Boolean
 
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     Dim bConnected As Boolean = True
 
@@ -1329,7 +1329,7 @@ L0:
             End If
         End If
 
-31:     On Error GoTo L0
+31:     On Error GoTo ErrorHandler
 
 40:     If Not (objSharePoint Is Nothing) Then
 
@@ -1337,7 +1337,7 @@ L0:
 
         End If
 64:     Exit Function
-L0:
+ErrorHandler:
 65:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "modSharePoint.populateFieldsToChoiceFieldSP")
 
     End Function
@@ -1349,13 +1349,13 @@ L0:
     Public Function populateFieldsToChoiceFieldSP(ByVal objSharePoint As cSharePointConnection, _
                                                   ByVal strChoiceSPField As String, ByVal strChoiceDisplayName As String, ByVal VarList As Object) As Boolean
 
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
 20:     Dim bConnected As Boolean = True
 
 31:     If objSharePoint IsNot Nothing Then
 
-32:         On Error GoTo L0
+32:         On Error GoTo ErrorHandler
 
 40:         If Not (objSharePoint Is Nothing) Then
 
@@ -1365,7 +1365,7 @@ L0:
         End If
 
 64:     Exit Function
-L0:
+ErrorHandler:
 65:     subGlobalErrorHandler(Err.Description, Err.Number, Erl, "modSharePoint.populateFieldsToChoiceFieldSP")
 
     End Function
@@ -1378,11 +1378,11 @@ L0:
     ''' no such attribute.
     ''' </summary>
     Public Function GetListGUID(ByVal objResponse As Xml.XmlNode) As String
-10:     On Error GoTo L0
+10:     On Error GoTo ErrorHandler
 
         Dim aAttribute As System.Xml.XmlAttribute
 
-15:     On Error GoTo L0
+15:     On Error GoTo ErrorHandler
 
 20:     If Not objResponse Is Nothing Then
 30:         For Each aAttribute In objResponse.Attributes
@@ -1396,7 +1396,7 @@ L0:
 90:     aAttribute = Nothing
 
         Exit Function
-L0:
+ErrorHandler:
 100:    subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.GetListGUID")
     End Function
 

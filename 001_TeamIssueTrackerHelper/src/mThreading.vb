@@ -15,7 +15,7 @@ Public Module mThreading
     ByVal strID As String, _
     ByRef dicAttachments As Dictionary(Of String, cNameValuePair))
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
 
         Dim objSafeItem As Object
@@ -30,14 +30,14 @@ Public Module mThreading
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Threading.ExtractAttachmentFilesFromOutlookItemToDictionary")
     End Sub
     Public Function GetHTMLListOfAttachments( _
     ByVal strID As String, _
     ByVal dicAttachments As Dictionary(Of String, cNameValuePair)) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim objCNVP As cNameValuePair
         Dim strFilename As String
@@ -66,7 +66,7 @@ L0:
         Return strHTMLAttachmentsList
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Threading.GetHTMLListOfAttachments")
 
     End Function
@@ -89,7 +89,7 @@ L0:
         Dim strImageFolder As String
         Dim strHTMLFullPath As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         strTempFolder = fncClearEndSlash(My.Computer.FileSystem.SpecialDirectories.Temp) & "\TPOS_" & GetRandom(999999, 111111)
         strFilename = GetRandom(10000, 99999)
@@ -136,7 +136,7 @@ L0:
         Return strHTMLBody
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "CaseHelper.GetHTMLBodyFromRTFMail")
 
     End Function
@@ -145,7 +145,7 @@ L0:
     ByVal strID As String, _
     ByRef dictAttachments As Dictionary(Of String, cNameValuePair))
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim strSPAttachment As String
         Dim strAttachment As String
@@ -181,7 +181,7 @@ L0:
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "CaseHelper.RemoveRedundantAttachmentsInSharePointIssueItem")
 
     End Sub
@@ -194,7 +194,7 @@ L0:
     Optional ByVal blnOpenInBrowser As Boolean = False, _
     Optional ByVal blnMarkResolved As Boolean = False)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim strSender As String
         Dim strRecipient As String
@@ -216,7 +216,7 @@ L0:
         strCaseBody = GetIssueBodyFromSharepointItem(strCaseID)
         Err.Clear()
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If strCaseBody <> "NIL" Then
 
@@ -270,7 +270,7 @@ get_text_from_outlook_item:
                 End If
                 Err.Clear()
 
-                On Error GoTo L0
+                On Error GoTo ErrorHandler
 
                 strThreadHeader = GetEmailThreadHeader(strSender, strRecipient, dateOfReceipt, Entry, strSnippetMessage, CStr(ouiMail.EntryID))
 
@@ -309,7 +309,7 @@ get_text_from_outlook_item:
             End If
         End If
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Threading.ProcessEmailThreadInCaseItem")
     End Sub
     Public Sub SaveIssueBodyToSharePoint(ByVal strID As String, _
@@ -329,7 +329,7 @@ L0:
         Dim objCNVP As cNameValuePair
         Dim strNotificationCaseNumber As Long
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If objSelectedConfigureList.Mappings.dicList.ContainsKey("HTMLBody") Then
             With objHTMLBodyCNVP
@@ -372,12 +372,12 @@ L0:
         End If
 
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailManager.SaveIssueBodyToSharePoint")
     End Sub
     Public Function NewAttachmentsHTML(ByVal strAttachmentsList As String) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim strNewAttachmentsHTML As String
         strNewAttachmentsHTML = "<table border=""1"" width=""100%"" bordercolor=""#808080"" " & _
@@ -391,7 +391,7 @@ L0:
         Return strNewAttachmentsHTML
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailManager.NewAttachmentsHTML")
     End Function
     Public Function GetEmailThreadHeader( _
@@ -407,7 +407,7 @@ L0:
         Dim strBGStyle As String
         Dim strHeading As String = ""
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         strSender = System.Net.WebUtility.HtmlEncode(strSender)
         strRecipient = System.Net.WebUtility.HtmlEncode(strRecipient)
@@ -460,7 +460,7 @@ L0:
         Return strParagraph
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailManager.GetEmailThreadHeader")
     End Function
     Public Function GetValidReceivedDate(ByVal ouiItem As Object) As DateTime
@@ -485,7 +485,7 @@ L0:
     Public Function ExtractDataFromHTML( _
     ByVal strHTMLBody As String) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim objDoc As Object
         Dim strNewBody As String
@@ -521,13 +521,13 @@ L0:
         Return strNewBody
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailConversation.ExtractRecentHTML")
     End Function
     Public Function ExtractDataFromText( _
     ByVal strBody As String) As String
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim lngIndex As Long
         Dim strNewBody As String
@@ -545,7 +545,7 @@ L0:
         ExtractDataFromText = strNewBody
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailConversation.ExtractRecentText")
     End Function
     Private Sub ExcludeAllAfterElement( _
@@ -605,7 +605,7 @@ L0:
     Private Function FormatName(ByVal Name As String) As String
 
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim aryName() As String
         If InStr(Name, ",") > 0 Then
@@ -616,13 +616,13 @@ L0:
         End If
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailConversation.FormatName")
     End Function
     Public Function fncGetBodyWithout_HTML_HEAD_BODY( _
             ByVal strHTMLDoc) As String
 
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         Dim lngEnd As Integer
         Dim lngStart As Integer
@@ -664,7 +664,7 @@ L0:
         End If
 
         Exit Function
-L1:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailConversation.fncGetBodyWithout_HTML_HEAD_BODY")
     End Function
     Public Function InsertNewReplyBodyToCaseBody(ByVal strReplyBody As String, _
@@ -679,7 +679,7 @@ L1:
 
         Dim strNewline As String = vbCrLf
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         strCaseBodyUpper = UCase(strCaseBody)
 
@@ -705,7 +705,7 @@ L1:
         Return strNewBody
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailConversation.InsertNewReplyBodyToCaseBody")
     End Function
     Public Function InsertNewReplyBodyToCaseBodyEnd(ByVal strReplyBody As String, _
@@ -719,7 +719,7 @@ L0:
 
         Dim strNewline As String = vbCrLf
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         strCaseBodyUpper = UCase(strCaseBody)
 
@@ -744,7 +744,7 @@ L0:
         Return strNewBody
 
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "EmailConversation.InsertNewReplyBodyToCaseBodyEnd")
     End Function
 

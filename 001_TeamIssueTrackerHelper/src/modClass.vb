@@ -14,7 +14,7 @@ Public Class cMappings
     ''' An unmapped Outlook field returns "".
     ''' </summary>
     Public Function GetSharePointField(ByVal strOutlookField As String) As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If dicList.ContainsKey(strOutlookField) Then
             With dicList.Item(strOutlookField)
                 GetSharePointField = .SharePointField
@@ -23,7 +23,7 @@ Public Class cMappings
             GetSharePointField = ""
         End If
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cMappings.GetSharePointField")
     End Function
     ''' <summary>
@@ -33,7 +33,7 @@ L0:
     ''' </summary>
     public Function GetOutlookField(ByVal strSharePointField As String) As String
         Dim mData As cMapping
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         For Each mData In Me.dicList.Values
             If mData.SharePointField = strSharePointField Then
                 GetOutlookField = mData.OutlookField
@@ -47,7 +47,7 @@ L0:
             End If
        Next
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cMappings.GetOutlookField")
     End Function
     ''' <summary>
@@ -58,7 +58,7 @@ L0:
         Dim mData As cMapping
         Dim strLocalData As String = ""
         Dim strData As String = ""
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If Me.dicList.Count > 0 Then
             For Each mData In Me.dicList.Values
                 If Not mData Is Nothing Then
@@ -77,7 +77,7 @@ L0:
         ToStringText = strData
         mData = Nothing
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cMappings.ToStringText")
     End Function
     Public Sub FromString(ByVal strFieldMappings As String)
@@ -86,7 +86,7 @@ L0:
         Dim mDetail As cMapping
         Dim intCount As Long
         Dim strDetail As Object
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Me.dicList = New Dictionary(Of String, cMapping)
         If Trim(strFieldMappings) = "" Then
             Exit Sub
@@ -112,7 +112,7 @@ L0:
         Next
         mDetail = Nothing
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description & vbNewLine & "Count=" & strFieldMappings, Err.Number, Erl, "cMappings.FromString")
     End Sub
 End Class
@@ -166,7 +166,7 @@ Public Class cGlobalSettings
     Public MessageTemplates As cMessageTemplates
 
     Public Sub New()
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         ' This must run before subLoadDefaultTemplates and before any cMessageTemplates lookup,
         ' because ConvertDisplayNameToDBName compares against these four entries. ReDim to 3 gives
         ' slots 0 to 3.
@@ -178,7 +178,7 @@ Public Class cGlobalSettings
         Me.MessageTemplates = New cMessageTemplates()
         mNotifications.subLoadDefaultTemplates(Me.MessageTemplates)
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.New")
     End Sub
 
@@ -187,7 +187,7 @@ L0:
     ''' apply only when the culture pattern is empty.
     ''' </summary>
     Sub GetDateTimeFormat()
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         strDateFormat = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
         If strDateFormat = "" Then
             strDateFormat = "M/d/yyyy"
@@ -198,7 +198,7 @@ L0:
         End If
         strDateTimeFormat = strDateFormat & " " & strTimeFormat
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Global.GetDateTimeFormat")
     End Sub
     Sub ReadGeneralSettings()
@@ -273,7 +273,7 @@ L0:
         ProblemTypes = ReadSettingFromRegistry("", "ProblemTypes", "")
         ProblemStatuses = ReadSettingFromRegistry("", "ProblemStatuses", "")
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ReadGeneralSettings")
     End Sub
     ''' <summary>
@@ -291,12 +291,12 @@ L0:
     ''' handler and the result is Nothing.
     ''' </summary>
     Public Function GetCommonConfigureListFromKey(ByVal strKey As String) As cConfiguredList
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim objList As cConfiguredList = Nothing
         objList = GetConfigureObjectFromDictionary(strKey, Me.objConfiguredListsMail)
         GetCommonConfigureListFromKey = objList
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ClientSettings.GetCommonConfigureListFromKey")
         Exit Function
     End Function
@@ -311,13 +311,13 @@ Public Class cMessageTemplates
         Dim TemplateName As String
         Dim mChildData As cMessageTemplate
         TemplateName = ConvertDisplayNameToDBName(TemplateDisplayName)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If Me.dicList.ContainsKey(TemplateName) Then
             On Error Resume Next
             mChildData = Me.dicList.Item(TemplateName)
             Err.Clear()
-            On Error GoTo L0
+            On Error GoTo ErrorHandler
             If Not mChildData Is Nothing Then
                 GetValue = mChildData.NotificationValue
             End If
@@ -328,13 +328,13 @@ Public Class cMessageTemplates
         End If
         mChildData = Nothing
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MessageTemplates.GetValue")
     End Function
     Sub SetValue(ByVal TemplateDisplayName As String, ByVal Value As String)
         Dim mChildData As cMessageTemplate
         Dim TemplateName As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         TemplateName = ConvertDisplayNameToDBName(TemplateDisplayName)
         mChildData = New cMessageTemplate()
         mChildData.NotificationName = TemplateName
@@ -347,7 +347,7 @@ L0:
         End If
         mChildData = Nothing
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MessageTemplates.SetValue")
     End Sub
     ''' <summary>
@@ -357,7 +357,7 @@ L0:
     ''' </summary>
     Private Function ConvertDisplayNameToDBName(ByVal TemplateDisplayName As String) As String
         Dim TemplateName As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Select Case TemplateDisplayName
             Case mNotifications.PRO_MESSAGETEMPLATE_DISPLAY(0)
                 TemplateName = "NotifyCallerOnNewTicket"
@@ -372,11 +372,11 @@ L0:
         End Select
         ConvertDisplayNameToDBName = TemplateName
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MessageTemplates.ConvertDisplayNameToDBName")
     End Function
     Public Sub FromString(ByVal strData As String)
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Me.dicList = New Dictionary(Of String, cMessageTemplate)
         If Trim(strData) = "" Then
             Exit Sub
@@ -398,7 +398,7 @@ L0:
         Next
         mChildData = Nothing
         Exit Sub
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MessageTemplates.FromString")
     End Sub
 
@@ -406,11 +406,11 @@ L0:
     ''' This is the inverse of FromString. An empty list gives "".
     ''' </summary>
     Public Function ToStringValues() As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim mData As cMessageTemplate
         Dim strTemp As String
         Dim strData As String = ""
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If Me.dicList.Count > 0 Then
             For Each mData In Me.dicList.Values
                 If Not mData Is Nothing Then
@@ -426,7 +426,7 @@ L0:
         ToStringValues = strData
         mData = Nothing
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "MessageTemplates.ToStringValues")
     End Function
 End Class
@@ -445,13 +445,13 @@ Public Class cMessageTemplate
     End Sub
 
     Public Function ToStringValues() As String
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim strData As String
         strData = EncodeValue(Me.NotificationName) & ";"
         strData = strData & EncodeValue(Me.NotificationValue)
         ToStringValues = strData
         Exit Function
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "cMessageTemplate.ToStringValues")
     End Function
 End Class

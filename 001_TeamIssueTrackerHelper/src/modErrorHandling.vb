@@ -29,9 +29,9 @@ Public Module modErrorHandling
     Public Sub subGlobalErrorHandler(ByVal strErrorDescription As String, ByVal intErrorNumber As Long, ByVal intErrorLine As Integer, ByVal strSubRoutine As String)
         ' The source is read first, because On Error clears the error object.
         Dim strSource As String = Err.Source
-        ' Any error while building or showing the report jumps to L1, is cleared, and the sub
+        ' Any error while building or showing the report jumps to ErrorHandler, is cleared, and the sub
         ' exits, so the handler never raises an error of its own.
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         Err.Clear()
 
@@ -64,15 +64,15 @@ Public Module modErrorHandling
             ' Modal, so the caller waits here until the user closes the report.
             .ShowDialog()
         End With
-L0:
+ExitProc:
         Exit Sub
 
-L1:
+ErrorHandler:
         ''' Just clear the error here so we can go back to where we were when error happened.
         Err.Clear()
 
-        ''' Resume at the L0 label.
-        Resume L0
+        ''' Resume at the ExitProc label.
+        Resume ExitProc
 
     End Sub
 

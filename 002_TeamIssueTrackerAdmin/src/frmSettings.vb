@@ -8,7 +8,7 @@ Public Class frmSettings
     ''' </summary>
     Private Sub GetSettings()
 
-1:      On Error GoTo L0
+1:      On Error GoTo ErrorHandler
 
 2:      Me.Text = "Team Settings : Advanced Team Options"
 
@@ -92,7 +92,7 @@ Public Class frmSettings
 
 ' Erl gives the numeric statement label that was executing when the error was raised, so the
 ' labels inside these procedures must stay numbered for the report to point at the failing step.
-L0:
+ErrorHandler:
 65:     Call modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Settings.GetSettings")
 
     End Sub
@@ -104,7 +104,7 @@ L0:
     ''' </summary>
     Private Sub SaveSettings()
 
-1:      On Error GoTo L0
+1:      On Error GoTo ErrorHandler
 
 2:      With TeamIssueTrackerHelper.mVariables.objTeamSettings
 
@@ -184,7 +184,7 @@ L0:
 
 ' If this handler runs, the form was not hidden, because Me.Hide comes after the persist call.
 ' cmdOK_Click still closes the form afterwards.
-L0:
+ErrorHandler:
 62:     Call modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Settings.SaveSettings")
     End Sub
 
@@ -224,7 +224,7 @@ L0:
     ''' </summary>
     Private Sub cmdChooseCommonAccount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdChooseCommonAccount.Click
 
-1:      On Error GoTo L0
+1:      On Error GoTo ErrorHandler
 
 2:      Dim objUser As TeamIssueTrackerHelper.cContact
 3:      objUser = TeamIssueTrackerHelper.mPickContactsFromGAL.GetUsersFromGAL(True)
@@ -237,7 +237,7 @@ L0:
 
 10:     Exit Sub
 
-L0:
+ErrorHandler:
 11:     Call modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl, "NewIssueForm.cmdChooseCaller_Click")
     End Sub
 
@@ -248,7 +248,7 @@ L0:
     ''' dependent controls in their designer state.
     ''' </summary>
     Private Sub chkAccountOutgoingMails_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAccountOutgoingMails.CheckedChanged
-1:      On Error GoTo L0
+1:      On Error GoTo ErrorHandler
 
 2:      txtCommonAccount.Enabled = chkAccountOutgoingMails.Checked
 3:      cmdChooseCommonAccount.Enabled = chkAccountOutgoingMails.Checked
@@ -257,7 +257,7 @@ L0:
 
 6:      Exit Sub
 
-L0:
+ErrorHandler:
 7:      Call modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl, "NewIssueForm.chkAccountOutgoingMails_CheckedChanged")
     End Sub
 
@@ -274,7 +274,7 @@ L0:
     ''' </summary>
     Private Sub cmdChooseUsersToNotifyOnNewTicket_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdChooseUsersToNotifyOnNewTicket.Click
 
-1:      On Error GoTo L0
+1:      On Error GoTo ErrorHandler
 
 2:      Dim objUsers As TeamIssueTrackerHelper.cContacts
 3:      objUsers = TeamIssueTrackerHelper.mPickContactsFromGAL.GetUsersFromGAL(False)
@@ -291,7 +291,7 @@ L0:
 
 12:     Exit Sub
 
-L0:
+ErrorHandler:
 13:     Call modErrorHandling.subGlobalErrorHandler(Err.Description, Err.Number, Erl, "NewIssueForm.cmdChooseTechnicians_Click")
 
     End Sub

@@ -31,7 +31,7 @@ Module modErrorHandling
         Dim strSource As String = Err.Source
         ' Any failure while building or showing the report is swallowed, so the handler itself
         ' never raises.
-        On Error GoTo L1
+        On Error GoTo ErrorHandler
 
         Err.Clear()
 
@@ -60,12 +60,12 @@ Module modErrorHandling
         End With
 
 
-L0:
+ExitProc:
         Exit Sub
 
-L1:
+ErrorHandler:
         Err.Clear()
-        Resume L0
+        Resume ExitProc
 
 
     End Sub

@@ -12,7 +12,7 @@ Public Module modMain
     ''' </summary>
     Public Sub Main()
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         Dim iParams As Integer
         Dim blnFirstRun As Boolean
@@ -70,7 +70,7 @@ Public Module modMain
 
                 Dim listSetting As New cConfiguredList
                 ' Expected form is "MappingMode|path|storeID|entryID". Field 0 is ignored, and
-                ' fewer than four fields raise an error that goes to L0.
+                ' fewer than four fields raise an error that goes to ErrorHandler.
                 If InStr(strCommand, "MappingMode") > 0 Then
                     Dim strArr As Object
 
@@ -134,7 +134,7 @@ dialogshow:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Admin.Main")
 
     End Sub
@@ -153,7 +153,7 @@ L0:
 
     Public Sub subLoadSection(ByVal iLocalAdminSections As eAdminSections)
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         ' Stored before the dialog opens, so it is already current while the form is shown.
         iAdminSections = iLocalAdminSections
@@ -182,7 +182,7 @@ L0:
 
         Exit Sub
 
-L0:
+ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "Main.subLoadSection")
 
     End Sub
