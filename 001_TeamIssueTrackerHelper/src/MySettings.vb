@@ -12,8 +12,8 @@ Public Class cMySettings
     ''' </summary>
     Public Sub SaveSettings()
 1:      On Error GoTo ErrHandl
-2:      Call mCommonCodes.WriteSettingToRegistry("", "UName", CStr(mEncrypt.fncEncrypt(Trim(UName))))
-3:      Call mCommonCodes.WriteSettingToRegistry("", "PWord", CStr(mEncrypt.fncEncrypt(Trim(PWord))))
+2:      Call mCommonCodes.WriteSettingToRegistry("", "UName", mEncrypt.fncEncrypt(Trim(UName)))
+3:      Call mCommonCodes.WriteSettingToRegistry("", "PWord", mEncrypt.fncEncrypt(Trim(PWord)))
 4:      Call mCommonCodes.WriteSettingToRegistry("", "SharePointSettingsSiteURL", Me.SharePointSettingsSiteURL)
 
 5:      Exit Sub
@@ -47,8 +47,8 @@ Public Class cNameValuePair
     ''' Expects "name;value". Text without a ';' fails on index 1, and there is no handler here. CID
     ''' is left unchanged.
     ''' </summary>
-    Public Sub FromString(ByVal strCot As String)
-        Dim varToParse = Split(strCot, ";")
+    Public Sub FromString(ByVal strNameValue As String)
+        Dim varToParse = Split(strNameValue, ";")
         Me.FieldName = varToParse(0)
         Me.FieldValue = varToParse(1)
     End Sub

@@ -142,7 +142,6 @@ ErrorHandler:
     Function ReadSettingsData() As Boolean
         On Error GoTo ErrorHandler
         Dim objNode As Object
-        Dim strValue As String = ""
         Dim strFields As String, strQuery As String, strFieldValues As String, strFieldName As String
         If SetupSettingsDataList() = False Then Exit Function
         strFields = GetSettingsDataFieldsXML()
@@ -363,7 +362,7 @@ ErrorHandler:
             WriteSettingToRegistry("", "CustomLists", objCustomLists.ToStringValues)
             WriteSettingToRegistry("", "NotificationTemplates", MessageTemplates.ToStringValues)
         End If
-        subSendMessage(0)
+        subSendMessage(SaveSettings)
         Exit Sub
 ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "TeamSettings.SaveTeamSettingsToRegistry")
@@ -526,17 +525,16 @@ ErrorHandler:
         Dim objResponse As XmlNode
         Dim strID As String = ""
         Dim strBatch As String
-        Dim blnError As Boolean = True
+        Dim blnConnected As Boolean = True
 
         objSettingsDataSharePoint = New cSharePointConnection
 
         objSettingsDataSharePoint.ServerPath = objMySettings.SharePointSettingsSiteURL
         objSettingsDataSharePoint.ListName = "TeamIssueTrackerSettings"
-        blnError = objSettingsDataSharePoint.ConnectLists(False)
+        blnConnected = objSettingsDataSharePoint.ConnectLists(False)
 
-        ' ConnectLists returning False ends the update with False before any batch is sent. A True
-        ' result lets the update go ahead, whatever the variable name says.
-        If Not blnError Then
+        ' ConnectLists returning False ends the update with False before any batch is sent.
+        If Not blnConnected Then
             UpdateSettingsDataItem = False
             Exit Function
         End If
@@ -578,7 +576,7 @@ ErrorHandler:
     Function SetupSettingsDataList() As Boolean
         On Error GoTo ErrorHandler
         Dim blnExists As Boolean = False, objList As XmlNode
-        Dim blnError As Boolean = False
+        Dim blnItemCreated As Boolean = False
         objSettingsDataSharePoint = New cSharePointConnection
         ' Site settings are loaded here if no one has read them yet. An empty site URL skips
         ' everything, and the function returns False.
@@ -597,7 +595,7 @@ ErrorHandler:
                         If .AddList("Settings data for Team Issue Tracker for Outlook and SharePoint") Then
                             If .AddNewFields(GetAddSettingsFieldsXML()) Then
                                 If .AddSettingItem Then
-                                    blnError = True
+                                    blnItemCreated = True
                                     blnExists = True
                                 Else
                                 End If
@@ -615,7 +613,7 @@ ErrorHandler:
                         If objSettingsDataSharePoint.AddSettingItem = False Then
                             blnExists = False
                         Else
-                            blnError = True
+                            blnItemCreated = True
                         End If
                     End If
                 End If
@@ -630,7 +628,7 @@ ErrorHandler:
             ' and the item are all created, and also after a missing item is added. Either way
             ' InitializeSettingsListData runs before SaveInitialSettings, so the first save writes
             ' those values.
-            If blnError Then
+            If blnItemCreated Then
                 InitializeSettingsListData()
                 SaveInitialSettings()
             End If
@@ -648,7 +646,6 @@ ErrorHandler:
         Dim objItems As XmlNode
         Dim strFields As String = ""
         Dim strQuery As String = ""
-        Dim strError As String = ""
         strFields = mSharePoint.GetSharePointFieldXML("Title")
         strQuery = GetSettingsDataQueryXML()
 
@@ -715,10 +712,10 @@ ErrorHandler:
     Function GetFormattedDateFromListCreatedDate(ByVal strDate As String) As Date
         On Error GoTo ErrorHandler
         Dim strYear As String, strMonthDay As String
-        Dim strDat As String
-        strDat = Left(strDate, 8)
-        strMonthDay = Right(strDat, 4)
-        strYear = Left(strDat, 4)
+        Dim strYearMonthDay As String
+        strYearMonthDay = Left(strDate, 8)
+        strMonthDay = Right(strYearMonthDay, 4)
+        strYear = Left(strYearMonthDay, 4)
         GetFormattedDateFromListCreatedDate = DateSerial(strYear, Left(strMonthDay, 2), Right(strMonthDay, 2))
         Exit Function
 ErrorHandler:

@@ -156,8 +156,8 @@ ErrorHandler:
     Public Function ChoicesValuesSP(ByVal strName As String, ByVal strDisplayName As String, ByVal VarList As Object) As String
 
 10:     Dim strString As String
-20:     Dim tString As String
-30:     Dim aString As String
+20:     Dim strFillInChoice As String
+30:     Dim strChoice As String
 40:     Dim blnAllowOwnValue As Boolean = False
 
 50:     On Error GoTo ErrorHandler
@@ -176,21 +176,21 @@ ErrorHandler:
         End If
 
 150:    If blnAllowOwnValue Then
-160:        tString = "FillInChoice=*TRUE*"
+160:        strFillInChoice = "FillInChoice=*TRUE*"
         Else
-170:        tString = "FillInChoice=*FALSE*"
+170:        strFillInChoice = "FillInChoice=*FALSE*"
         End If
 
 180:    strString = "<Method ID=*1*>"
-190:    strString = strString & "<Field Type=*Choice* Name=*" & strName & "* DisplayName=*" & strDisplayName & "* " & tString & " Required=*FALSE* FromBaseType=*TRUE*>"
+190:    strString = strString & "<Field Type=*Choice* Name=*" & strName & "* DisplayName=*" & strDisplayName & "* " & strFillInChoice & " Required=*FALSE* FromBaseType=*TRUE*>"
 
 200:    If UBound(VarList) <> -1 Then
 
 210:        strString = strString & "<CHOICES>"
 
-220:        For Each aString In VarList
+220:        For Each strChoice In VarList
 
-230:            strString = strString & "<CHOICE>" & fncHTMLEncode(aString) & "</CHOICE>"
+230:            strString = strString & "<CHOICE>" & fncHTMLEncode(strChoice) & "</CHOICE>"
             Next
 
 250:        strString = strString & "</CHOICES>"
@@ -443,7 +443,6 @@ ErrorHandler:
 40:     Dim strConnectedListName As String
 50:     Dim strConnectedListGUID As String
 60:     Dim strConnectedListView As String
-70:     Dim strPlainTextField As String
 
 
 72:     bConnected = True
@@ -476,7 +475,6 @@ ErrorHandler:
         End If
 
 
-90:     strPlainTextField = objBodyNamePair.FieldValue
 
         On Error GoTo ErrorHandler
 
@@ -548,7 +546,6 @@ ErrorHandler:
         Dim bConnected As Boolean
 
         Dim objResponse As System.Xml.XmlNode
-        Dim aAttribute As System.Xml.XmlAttribute
 
         Dim strConnectedListName As String
         Dim strConnectedListGUID As String
@@ -628,7 +625,6 @@ ErrorHandler:
 
         DeleteItemFromSharePoint = blnSuccess
 10:     objResponse = Nothing
-20:     aAttribute = Nothing
         Exit Function
 ErrorHandler:
         subGlobalErrorHandler(Err.Description & vbNewLine & vbNewLine & strString, Err.Number, Erl, "modSharePoint.DeleteItemFromSharePoint")
@@ -643,11 +639,11 @@ ErrorHandler:
     ''' <summary>
     ''' CREATE or UPDATE a SHAREPOINT ITEM
     ''' </summary>
-    ''' <param name="iOperationMode">Describes which function needs to perform such as "New" or "Update"</param>
+    ''' <param name="strOperationMode">Describes which function needs to perform such as "New" or "Update"</param>
     ''' <param name="dicFieldsToUpdate">Table of values representing the field names and its values</param>
-    ''' <param name="strReportID">The SharePoint "ID" value to be updated. This is only used on iOperationMode = "Update"</param>
+    ''' <param name="strReportID">The SharePoint "ID" value to be updated. This is only used on strOperationMode = "Update"</param>
     ''' <returns>Returns the result ID of the SharePoint function.</returns>
-    Public Function PerformSharePointOperation(ByRef iOperationMode As String, _
+    Public Function PerformSharePointOperation(ByRef strOperationMode As String, _
                                                ByVal dicFieldsToUpdate As Dictionary(Of String, cNameValuePair), _
                                                ByRef dictAttachments As Dictionary(Of String, cNameValuePair), _
                                                Optional ByVal strReportID As String = "0") As String
@@ -704,23 +700,23 @@ ErrorHandler:
 
             ' Runs at most twice. When an Update returns no ows_ID, the mode switches to "New" and
             ' the same fields are sent again as a new item, and RetryCount stops a second fall
-            ' back. Because iOperationMode is ByRef, the caller sees "New" afterwards. Attachments
+            ' back. Because strOperationMode is ByRef, the caller sees "New" afterwards. Attachments
             ' are then uploaded without the Update check for files already on the item.
             Do
-80:             If iOperationMode = "New" Then
+80:             If strOperationMode = "New" Then
 90:                 strString = Replace("<Method ID='1' Cmd='New'>", "'", """")
-100:            ElseIf iOperationMode = "Update" Then
+100:            ElseIf strOperationMode = "Update" Then
 110:                strString = Replace("<Method ID='1' Cmd='Update'>", "'", """")
                     'Add the ID
 120:                strString = strString & "<Field Name='ID'>" & fncHTMLEncode(strReportID) & "</Field>"
 
-                ElseIf iOperationMode = "Delete" Then
+                ElseIf strOperationMode = "Delete" Then
                     'For delete. This is created for future reference.
 130:                strString = Replace("<Method ID='1' Cmd='Delete'>", "'", """")
 140:                strString = strString & "<Field Name='ID'>" & fncHTMLEncode(strReportID) & "</Field>"
                 End If
 
-150:            If iOperationMode <> "Delete" Then
+150:            If strOperationMode <> "Delete" Then
 160:                For Each aNewField In dicFieldsToUpdate.Values
 170:                    strString = strString & fncAddField(aNewField.FieldName, aNewField.FieldValue)
                     Next
@@ -734,7 +730,7 @@ ErrorHandler:
 
 220:                If objResponse.HasChildNodes Then
 230:                    If objResponse.FirstChild.HasChildNodes Then
-240:                        If iOperationMode = "New" Then
+240:                        If strOperationMode = "New" Then
 250:                            If objResponse.FirstChild.ChildNodes(2) Is Nothing Then
 260:                                MsgBox("Recent changes in the 'Setting Options' have modified the existing Mappings between required fields." & vbNewLine & vbNewLine & "Update the mapping configurations of '" & objSharePoint.ListName & "' list and try again!", MsgBoxStyle.Critical, "Team Issue Tracker Helper")
 270:                                PerformSharePointOperation = ""
@@ -752,7 +748,7 @@ ErrorHandler:
 310:                                    Exit For
                                     End If
                                 Next
-330:                        ElseIf iOperationMode = "Update" Then
+330:                        ElseIf strOperationMode = "Update" Then
                                 'Pick up the header and description of the first result
 340:                            For Each aAttribute In objResponse.FirstChild.ChildNodes(1).Attributes
 350:                                If aAttribute.Name = "ows_ID" Then
@@ -760,7 +756,7 @@ ErrorHandler:
 370:                                    Exit For
                                     End If
                                 Next
-390:                        ElseIf iOperationMode = "Delete" Then
+390:                        ElseIf strOperationMode = "Delete" Then
 400:                            strResult = objResponse.FirstChild.ChildNodes(0).InnerText
 
 410:                            If strResult = "0x00000000" Then
@@ -782,10 +778,10 @@ ErrorHandler:
                 End If
 
                 'When the item to update is not found, create it instead (once)
-480:            If Not (strResult = "" And iOperationMode = "Update") Then Exit Do
+480:            If Not (strResult = "" And strOperationMode = "Update") Then Exit Do
 490:            If RetryCount >= 1 Then Exit Do
 
-510:            iOperationMode = "New"
+510:            strOperationMode = "New"
 520:            RetryCount = RetryCount + 1
             Loop
 
@@ -794,7 +790,7 @@ ErrorHandler:
             ' "New" after a fall back.
             On Error GoTo ErrorHandler
 560:        If strResult <> "" Then
-570:            AttachFilesToSharePointItem(iOperationMode, strConnectedListView, strResult, dictAttachments)
+570:            AttachFilesToSharePointItem(strOperationMode, strConnectedListView, strResult, dictAttachments)
             End If
         End If
 
@@ -817,7 +813,7 @@ ErrorHandler:
     ''' deleted locally; upload errors are ignored, so the local file is deleted either way. Uses
     ''' the shared objSharePoint, which must already be connected to the same list.
     ''' </summary>
-    Public Sub AttachFilesToSharePointItem(ByVal iOperationMode As String, ByVal ListID As String, ByVal strID As String, ByVal dictAttachments As Dictionary(Of String, cNameValuePair))
+    Public Sub AttachFilesToSharePointItem(ByVal strOperationMode As String, ByVal ListID As String, ByVal strID As String, ByVal dictAttachments As Dictionary(Of String, cNameValuePair))
 
         '* Parameters:
         '*         ListID - is the guid of the sharepoint list
@@ -828,7 +824,7 @@ ErrorHandler:
 
         ' Other modes, including "New" after an Update fall back, skip this check and upload every
         ' file.
-        If iOperationMode = "Update" Then
+        If strOperationMode = "Update" Then
 
 
             '//// Check the attachments in Sharepoint and skip those already there
@@ -1225,8 +1221,8 @@ ErrorHandler:
         Dim bConnected As Boolean
         ' The ID is compared as a Counter value, the field type SharePoint uses for item IDs.
         Dim strWhere As String
-        Dim strXMLQuery As String
-        Dim hResult As String = ""
+        Dim strViewFields As String
+        Dim strHTMLBody As String = ""
 
 60:     Dim blnFoundLookupField As Boolean = False
 
@@ -1238,9 +1234,9 @@ ErrorHandler:
             Exit Function
         End If
 
-160:    strXMLQuery = "<FieldRef Name=*ID*></FieldRef>"
-170:    strXMLQuery = strXMLQuery & "<FieldRef Name=*" & GetSharePointFieldName("HTMLBody") & "*></FieldRef>"
-180:    strXMLQuery = Replace(strXMLQuery, "*", """")
+160:    strViewFields = "<FieldRef Name=*ID*></FieldRef>"
+170:    strViewFields = strViewFields & "<FieldRef Name=*" & GetSharePointFieldName("HTMLBody") & "*></FieldRef>"
+180:    strViewFields = Replace(strViewFields, "*", """")
 
 190:    strWhere = "<Where><Eq>"
 200:    strWhere = strWhere & "<FieldRef Name=""ID"" />"
@@ -1251,17 +1247,14 @@ ErrorHandler:
 
 240:        Dim resp As Xml.XmlNode
 
-250:        resp = objSharePoint.GetListItems(strXMLQuery, strWhere)
+250:        resp = objSharePoint.GetListItems(strViewFields, strWhere)
 
-            Dim intCtr As Long
             Dim aAttribute As System.Xml.XmlAttribute
             ' resp.ChildNodes(1) is taken as the data element whose children are the rows. A
             ' response with fewer children raises an error that goes to the handler.
             Dim aZRow As Xml.XmlNode
 
 260:        For Each aZRow In resp.ChildNodes(1).ChildNodes
-270:            intCtr = intCtr + 1
-
 280:            If Not aZRow.Attributes Is Nothing Then
 290:                For Each aAttribute In aZRow.Attributes
 
@@ -1273,7 +1266,7 @@ ErrorHandler:
 300:                    strColumnName = Replace(aAttribute.Name, "ows_", "")
 
 310:                    If strColumnName = GetSharePointFieldName("HTMLBody") Then
-320:                        hResult = aAttribute.Value
+320:                        strHTMLBody = aAttribute.Value
 330:                        blnFoundLookupField = True
 340:                        Exit For
                         End If
@@ -1285,10 +1278,10 @@ ErrorHandler:
         End If
 
 370:    If blnFoundLookupField = False Then
-380:        hResult = "NIL"
+380:        strHTMLBody = "NIL"
         End If
 
-390:    GetIssueBodyFromSharepointItem = hResult
+390:    GetIssueBodyFromSharepointItem = strHTMLBody
 
         Exit Function
 ErrorHandler:
@@ -1350,8 +1343,6 @@ ErrorHandler:
                                                   ByVal strChoiceSPField As String, ByVal strChoiceDisplayName As String, ByVal VarList As Object) As Boolean
 
 10:     On Error GoTo ErrorHandler
-
-20:     Dim bConnected As Boolean = True
 
 31:     If objSharePoint IsNot Nothing Then
 
