@@ -483,7 +483,7 @@ ErrorHandler:
                     Call SaveConfiguredListsToSharePointSettings(DefaultFolderMode, CommonConfiguredLists)
                     Call AddUpdateChoiceItems()
 
-                    Call subSendMessage(0) 'fire event to let client code knows the folder has been setup
+                    Call subSendMessage(enMessagingMode.MappingFieldsSaved) 'fire event to let client code knows the folder has been setup
 
                 End With
 

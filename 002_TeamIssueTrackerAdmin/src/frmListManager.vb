@@ -117,7 +117,7 @@ PROC_ERR:
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         subSaveSettings()
-        subSendMessage(0)
+        subSendMessage(SaveSettings)
         Me.Close()
     End Sub
 

@@ -136,7 +136,7 @@ PROC_ERR:
     ''' </summary>
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         subSaveSettings()
-        subSendMessage(0)
+        subSendMessage(SaveSettings)
         Me.Close()
     End Sub
 

@@ -48,7 +48,7 @@ PROC_ERR:
     ''' </summary>
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         If objControl.SaveGlobalSettings = True Then
-            subSendMessage(0)
+            subSendMessage(SaveSettings)
             IsSaved = True
             Me.Hide()
         End If
