@@ -12,10 +12,8 @@ Imports Microsoft.Office.Interop.Outlook
 ''' </summary>
 Public Class cDataEmpty
     Public dicList As Dictionary(Of String, String)
-    Private Const CHOICE_SEPARATOR As String = ";#0;#"
     Public dicFieldsToUpdate As New Dictionary(Of String, cNameValuePair)
     Public dicAttachments As New Dictionary(Of String, cNameValuePair)
-    Private BodyNamePairValue As cNameValuePair
 
     Sub New()
         dicList = New Dictionary(Of String, String)()
@@ -28,18 +26,14 @@ Public Class cDataEmpty
     ''' </summary>
     Public Function FromSharePointTicket(ByVal TicketID As String) As Boolean
         'Called after getcase - 20120404
-        Dim intCount As Long
         On Error GoTo ErrorHandler
         ' Replaces the shared objSharePoint with a fresh connection on every call.
         objSharePoint = New cSharePointConnection()
         Dim boolExecutionStatus As Boolean
-        Dim SPFieldNameValuePair As Boolean
         Dim mapFieldToAdd As cMapping
-        Dim strSPValue As String = ""
-        SPFieldNameValuePair = False
 
         'Service query object:
-        Dim CAMLQuery As String
+        Dim strViewFields As String
         Dim strQuery As String
 
         If objSelectedConfigureList Is Nothing Then Return False
@@ -55,12 +49,12 @@ Public Class cDataEmpty
 
         ' Builds the view fields: ID plus every mapped SharePoint field. Asterisks mark where the
         ' quotes go.
-        CAMLQuery = "<FieldRef Name=*ID*></FieldRef>"
+        strViewFields = "<FieldRef Name=*ID*></FieldRef>"
         For Each mapFieldToAdd In objSelectedConfigureList.Mappings.dicList.Values
-            CAMLQuery = CAMLQuery & "<FieldRef Name=*" & mapFieldToAdd.SharePointField & "*></FieldRef>"
+            strViewFields = strViewFields & "<FieldRef Name=*" & mapFieldToAdd.SharePointField & "*></FieldRef>"
         Next
         ' Turns every asterisk into a double quote, so the field names end up quoted in the CAML.
-        CAMLQuery = Replace(CAMLQuery, "*", Chr(34))
+        strViewFields = Replace(strViewFields, "*", Chr(34))
 
         strQuery = "<Where><Eq>"
         strQuery = strQuery & "<FieldRef Name=" & Chr(34) & _
@@ -70,36 +64,33 @@ Public Class cDataEmpty
         strQuery = strQuery & "</Eq></Where>"
 
         If Not objSharePoint.ServerPath = "" Then
-            Dim objList As XmlNode = objSharePoint.GetListItems(CAMLQuery, strQuery)
+            Dim objList As XmlNode = objSharePoint.GetListItems(strViewFields, strQuery)
 
             'Parse the results of the query:
             Dim strSPName As String
 
-            Dim objXmlNodes As XmlNode
-            Dim intItemIndex As Integer
+            Dim objXmlNode As XmlNode
             Dim attLoop As XmlAttribute
 
             ' Only the second child node of the result (index 1) is read as the row set.
             Dim RowSetNodes As XmlNode = objList.ChildNodes.Item(1)
 
             'Move each item's name and value into the dictionary
-            For Each objXmlNodes In RowSetNodes.ChildNodes
-                intCount += 1
-                If Not objXmlNodes.Attributes Is Nothing Then
+            For Each objXmlNode In RowSetNodes.ChildNodes
+                If Not objXmlNode.Attributes Is Nothing Then
 
-                    For Each attLoop In objXmlNodes.Attributes
+                    For Each attLoop In objXmlNode.Attributes
                         ' Returned attribute names carry an "ows_" prefix. It is removed so they
                         ' match the mapping's SharePointField.
                         strSPName = Replace(attLoop.Name, "ows_", "")
                         For Each mapFieldToAdd In objSelectedConfigureList.Mappings.dicList.Values
                             If strSPName = mapFieldToAdd.SharePointField Then
 
-                                strSPValue = attLoop.Value
                                 ' Dictionary.Add raises an error if this Outlook field already has
                                 ' a value. That can happen when more than one row comes back or
                                 ' two mappings share an Outlook field. The error jumps to
                                 ' ErrorHandler and the function returns False.
-                                dicList.Add(mapFieldToAdd.OutlookField, strSPValue)
+                                dicList.Add(mapFieldToAdd.OutlookField, attLoop.Value)
                                 ' Stops at the first mapping that uses this SharePoint field.
                                 Exit For
                             End If
@@ -129,9 +120,7 @@ ErrorHandler:
         Dim mapFieldToAdd As cMapping
         Dim strTechName As String
         Dim strCallerFullName As String
-        Dim objFieldValue As Object
 
-        Dim strReturnVal As String = ""
 
         If objSelectedConfigureList.Mappings.dicList.Count > 0 Then
             For Each mapFieldToAdd In objSelectedConfigureList.Mappings.dicList.Values
@@ -248,7 +237,6 @@ ErrorHandler:
             Next
 
             mapFieldToAdd = Nothing
-            objFieldValue = Nothing
         End If
         Exit Sub
 ErrorHandler:
@@ -259,14 +247,13 @@ ErrorHandler:
     ''' Returns Nothing when an error occurs. Each call opens a new connection and replaces the
     ''' shared objSharePoint.
     ''' </summary>
-    Public Function GetSharePointUserName(ByVal strTechEmail As String) As String
+    Public Function GetSharePointUserName(ByVal strEmail As String) As String
 
-        Dim boolConnectSuccess As Boolean = True
         On Error GoTo ErrorHandler
 
         objSharePoint = New cSharePointConnection()
         Call AssignSharePointPathAndName(objSharePoint)
-        GetSharePointUserName = objSharePoint.ConnectUser(strTechEmail, False)
+        GetSharePointUserName = objSharePoint.ConnectUser(strEmail, False)
         Exit Function
 ErrorHandler:
         Call subGlobalErrorHandler(Err.Description, Err.Number, Erl, "CaseData.GetSharePointUserName")
@@ -318,7 +305,6 @@ ErrorHandler:
         Dim mapFieldToAdd As cMapping
 
 
-        Dim strReturnVal As String = ""
 
         If objSelectedConfigureList.Mappings.dicList.Count > 0 Then
             For Each mapFieldToAdd In objSelectedConfigureList.Mappings.dicList.Values
@@ -329,8 +315,7 @@ ErrorHandler:
                 End If
             Next
 
-            strReturnVal = PerformSharePointOperation("New", dicFieldsToUpdate, dicAttachments, "0")
-            ToSharePoint = strReturnVal
+            ToSharePoint = PerformSharePointOperation("New", dicFieldsToUpdate, dicAttachments, "0")
         Else
             ToSharePoint = ""
         End If
@@ -383,13 +368,13 @@ ErrorHandler:
     ''' </summary>
     Public Function ReplacePlaceHolderVariables(ByVal strContent As String, ByVal TicketID As String) As String
         On Error GoTo ErrorHandler
-        Dim Str4EmailLink As String
+        Dim strTicketURL As String
         Dim strReplacedContent As String
         Dim strTicketID As String
-        Str4EmailLink = GetTicketURLToEmbedToMail(TicketID, objSelectedConfigureList.ListSiteURL, objSelectedConfigureList.ListName)
+        strTicketURL = GetTicketURLToEmbedToMail(TicketID, objSelectedConfigureList.ListSiteURL, objSelectedConfigureList.ListName)
         ' The ticket link is built in two steps: first the item URL, then the notification form of
         ' it.
-        Str4EmailLink = GetTicketURLForNotificationEmail(Str4EmailLink, TicketID)
+        strTicketURL = GetTicketURLForNotificationEmail(strTicketURL, TicketID)
 
         strReplacedContent = strContent
 
@@ -397,7 +382,7 @@ ErrorHandler:
         strTicketID = GetPrefixCodeAndID(TicketID, objSelectedConfigureList.PrefixCode, False)
 
         strReplacedContent = Replace(strReplacedContent, "TIT_TICKET_ID", strTicketID)
-        strReplacedContent = Replace(strReplacedContent, "TIT_TICKET_URL", Str4EmailLink)
+        strReplacedContent = Replace(strReplacedContent, "TIT_TICKET_URL", strTicketURL)
         strReplacedContent = Replace(strReplacedContent, "TIT_CALLER_NAME", Me.GetValidValue("SenderName"))
         strReplacedContent = Replace(strReplacedContent, "TIT_CALLER_EMAIL", Me.GetValidValue("SenderEmailAddress"))
         strReplacedContent = Replace(strReplacedContent, "TIT_CALLER_COMPANY", Me.GetValidValue("SenderCompanyName"))
@@ -487,39 +472,34 @@ ErrorHandler:
             mySetting = Me.dicList.Item(PropName)
             Err.Clear()
             If Not mySetting Is Nothing Then
-                Dim MySettingValue As Object
                 Select Case intDataType
                     Case VariantType.String
                         ReturnValue = CType(mySetting.strPropValue, String)
                     Case VariantType.Boolean
-                        MySettingValue = mySetting.strPropValue
 
                         On Error Resume Next
                         ' Preset so that a value that cannot convert to Boolean yields False.
                         ReturnValue = False
-                        ReturnValue = CType(MySettingValue, Boolean)
+                        ReturnValue = CType(mySetting.strPropValue, Boolean)
                         Err.Clear()
 
                     Case VariantType.Integer
-                        MySettingValue = mySetting.strPropValue
                         ' Non-numeric text yields 0 rather than an error.
-                        If IsNumeric(MySettingValue) Then
-                            ReturnValue = CType(MySettingValue, Integer)
+                        If IsNumeric(mySetting.strPropValue) Then
+                            ReturnValue = CType(mySetting.strPropValue, Integer)
                         Else
                             ReturnValue = 0
                         End If
 
                     Case VariantType.Long
-                        MySettingValue = mySetting.strPropValue
-                        If IsNumeric(MySettingValue) Then
-                            ReturnValue = CType(MySettingValue, Long)
+                        If IsNumeric(mySetting.strPropValue) Then
+                            ReturnValue = CType(mySetting.strPropValue, Long)
                         Else
                             ReturnValue = 0
                         End If
 
                     Case VariantType.Date
-                        MySettingValue = mySetting.strPropValue
-                        ReturnValue = CType(MySettingValue, Date)
+                        ReturnValue = CType(mySetting.strPropValue, Date)
                 End Select
             End If
         Else
@@ -597,7 +577,7 @@ ErrorHandler:
     Public Function ToStringText() As String
         Dim mySetting As cGeneralSetting
         Dim strValue As String
-        Dim strExec As String = ""
+        Dim strResult As String = ""
         On Error GoTo ErrorHandler
         If Me.dicList.Count > 0 Then
             For Each mySetting In Me.dicList.Values
@@ -605,14 +585,14 @@ ErrorHandler:
                     strValue = EncodeValue(.strPropName) & ";"
                     strValue = strValue & EncodeValue(.strPropValue)
                 End With
-                If Not strExec = "" Then
-                    strExec = strExec & ":" & strValue
+                If Not strResult = "" Then
+                    strResult = strResult & ":" & strValue
                 Else
-                    strExec = strValue
+                    strResult = strValue
                 End If
             Next
         End If
-        ToStringText = strExec
+        ToStringText = strResult
 
         mySetting = Nothing
         Exit Function

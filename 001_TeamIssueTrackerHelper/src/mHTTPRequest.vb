@@ -11,14 +11,13 @@ Public Module mHTTPRequest
     Public Function ExecuteUrl(
     ByVal fullUrl As String,
     Optional ByVal bAllowAutoRedirect As Boolean = True,
-    Optional ByVal iTimeout As Int32 = -1) As String
+    Optional ByVal iTimeout As Int32 = System.Threading.Timeout.Infinite) As String
 
         Dim oWebRequest As System.Net.HttpWebRequest
         Dim oWebResponse As System.Net.HttpWebResponse = Nothing
         Dim oResponseStream As System.IO.Stream
         Dim oStreamReader As System.IO.StreamReader
         Dim sResponseHtml As String
-        Dim urlEncoding As System.Text.Encoding
 
         ''' HTTP location request
         Try
@@ -27,7 +26,7 @@ Public Module mHTTPRequest
 
             ''' configure request.
             oWebRequest.AllowAutoRedirect = bAllowAutoRedirect
-            ' The default -1 is Timeout.Infinite, so the request waits with no time limit.
+            ' The default, Timeout.Infinite, lets the request wait with no time limit.
             oWebRequest.Timeout = iTimeout
 
             Try
@@ -41,8 +40,7 @@ Public Module mHTTPRequest
                         ''' Return the body of the response using StreamReader
                         oResponseStream = oWebResponse.GetResponseStream()
                         ' The body is decoded as UTF-8 whatever charset the response declares.
-                        urlEncoding = System.Text.Encoding.UTF8
-                        oStreamReader = New System.IO.StreamReader(oResponseStream, urlEncoding)
+                        oStreamReader = New System.IO.StreamReader(oResponseStream, System.Text.Encoding.UTF8)
                         sResponseHtml = oStreamReader.ReadToEnd()
                         Return sResponseHtml
 

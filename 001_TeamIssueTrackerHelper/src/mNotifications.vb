@@ -55,7 +55,7 @@ Public Module mNotifications
 
         Exit Sub
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.LoadDefaultTemplates")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.LoadDefaultTemplates")
     End Sub
 
     Public Function ExtractResourceTextContent(ByVal strRescID As String) As String
@@ -77,7 +77,7 @@ ErrorHandler:
         ExtractResourceTextContent = strResult
         Exit Function
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Global.ExtractResourceTextContent")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Global.ExtractResourceTextContent")
     End Function
 
 
@@ -103,7 +103,7 @@ ErrorHandler:
         GetEmailTemplate = strResult
         Exit Function
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.GetEmailTemplate")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.GetEmailTemplate")
     End Function
 
 
@@ -128,7 +128,7 @@ ErrorHandler:
         GetEmailNotificationSubject = strResult
         Exit Function
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.GetEmailNotificationSubject")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.GetEmailNotificationSubject")
     End Function
 
 
@@ -138,7 +138,7 @@ ErrorHandler:
         Dim oEmailItem As Outlook.MailItem, objMessage
         Dim strTemplate As String
         Dim strSubject As String
-        Dim strSenderEmail As String = ""
+        Dim strRecipientEmail As String = ""
 
         strTemplate = GetEmailTemplate(intNotificationName)
         strSubject = GetEmailNotificationSubject(intNotificationName)
@@ -149,21 +149,20 @@ ErrorHandler:
         strTemplate = objData.ReplacePlaceHolderVariables(strTemplate, TicketID)
         strSubject = objData.ReplacePlaceHolderVariables(strSubject, TicketID)
 
-        ' Picks the recipient by notification type. Despite its name, strSenderEmail is only ever
-        ' used as the To address.
+        ' Picks the recipient by notification type.
         If intNotificationName = enNotification.NotifyCallerOnNewTicket Then
             'send data from converted email in notifycaller on new ticket
-            strSenderEmail = objData.dicList.Item("SenderEmailAddress")
+            strRecipientEmail = objData.dicList.Item("SenderEmailAddress")
         ElseIf intNotificationName = enNotification.NotifyUsersOnNewTicket Then
             'notify users on new ticket
-            strSenderEmail = objClientSettings.strNotifyTheseUsersOnNewTicket
+            strRecipientEmail = objClientSettings.strNotifyTheseUsersOnNewTicket
         Else
             'send data to technician email when reply received / send assignment email to technician
-            strSenderEmail = strAssignedToEmail
+            strRecipientEmail = strAssignedToEmail
         End If
 
         ' No recipient means nothing is created and no error is raised.
-        If strSenderEmail = "" Then Exit Sub
+        If strRecipientEmail = "" Then Exit Sub
         ' From here failures in creating or filling the Outlook item are skipped instead of
         ' reaching ErrorHandler, which is why the item is checked for Nothing next. The handler comes back
         ' only for the send block further down.
@@ -188,7 +187,7 @@ ErrorHandler:
                 ' BillingInformation carries the per-type heading from
                 ' GetSnippedNotificationString. It is empty for an unknown type.
                 .BillingInformation = GetSnippedNotificationString(intNotificationName)
-                .To = strSenderEmail
+                .To = strRecipientEmail
 
                 .Save()
             End With
@@ -244,7 +243,7 @@ ExitProc:
         oEmailItem = Nothing
         Exit Sub
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.EmailNotificationManager")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.EmailNotificationManager")
         Resume ExitProc
     End Sub
 
@@ -261,7 +260,7 @@ ErrorHandler:
         End If
         Exit Sub
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationToCallerWhenTicketAlloted")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.SendEmailNotificationToCallerWhenTicketAlloted")
     End Sub
 
 
@@ -275,7 +274,7 @@ ErrorHandler:
         End If
         Exit Sub
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationOnTicketAssignment")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.SendEmailNotificationOnTicketAssignment")
     End Sub
 
 
@@ -296,7 +295,7 @@ ErrorHandler:
         End If
         Exit Sub
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationOnReplyReceived")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.SendEmailNotificationOnReplyReceived")
     End Sub
 
 
@@ -311,15 +310,10 @@ ErrorHandler:
         End If
         Exit Sub
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.SendEmailNotificationToUsersOnNewTicket")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.SendEmailNotificationToUsersOnNewTicket")
     End Sub
 
-    ''' <summary>
-    ''' Duplicate On Error lines have the same effect as one.
-    ''' </summary>
     Public Function GetSnippedNotificationString(ByVal OutputOption As enNotification) As String
-        On Error GoTo ErrorHandler
-
         On Error GoTo ErrorHandler
 
         Dim strResult As String
@@ -339,7 +333,7 @@ ErrorHandler:
 
         Exit Function
 ErrorHandler:
-        subGlobalErrorHandler((Err.Description), Err.Number, Erl(), "Notifications.GetSnippedNotificationString")
+        subGlobalErrorHandler(Err.Description, Err.Number, Erl(), "Notifications.GetSnippedNotificationString")
     End Function
 
 End Module

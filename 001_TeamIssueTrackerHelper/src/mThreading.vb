@@ -19,13 +19,12 @@ Public Module mThreading
 
 
         Dim objSafeItem As Object
-        Dim strCaseFolder As String = ""
 
         objSafeItem = mRedemption.GetSafeObject(objMailItem)
 
         If Not objSafeItem Is Nothing Then
 
-            strCaseFolder = mSharePoint.CopyAttachmentsToTicket(objSafeItem, dicAttachments)
+            mSharePoint.CopyAttachmentsToTicket(objSafeItem, dicAttachments)
 
         End If
 
@@ -98,7 +97,7 @@ ErrorHandler:
 
         On Error Resume Next
         My.Computer.FileSystem.CreateDirectory(strTempFolder)
-        objMailItem.SaveAs(strHTMLFullPath, 5)
+        objMailItem.SaveAs(strHTMLFullPath, Outlook.OlSaveAsType.olHTML)
         Err.Clear()
 
         If My.Computer.FileSystem.FileExists(strHTMLFullPath) Then
@@ -148,7 +147,6 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim strSPAttachment As String
-        Dim strAttachment As String
         Dim strListName As String = objSelectedConfigureList.ListName
         Dim objSPAttachments As Xml.XmlNode
         Dim objSPAttachment As Xml.XmlNode
@@ -204,9 +202,7 @@ ErrorHandler:
         Dim strNewBody As String
         Dim strMailBody As String
         Dim dateOfReceipt As Date
-        Dim strEntryID As String
         Dim strAttachmentHTML As String
-        Dim blnHasAttachments As Boolean
         Dim dicAttachments As New Dictionary(Of String, cNameValuePair)
         Dim strMailClass As String
 
@@ -228,11 +224,11 @@ ErrorHandler:
 
                 If OutlookVersion() > 11 Then
 
-                    If ouiMail.BodyFormat = 2 Then
+                    If ouiMail.BodyFormat = Outlook.OlBodyFormat.olFormatHTML Then
                         strMailBody = GetSafeBodyFromOutlookItemForSharePointUpdate(ouiMail, strCaseID)
                         strNewBodyToAdd = ExtractDataFromHTML(strMailBody)
 
-                    ElseIf ouiMail.BodyFormat = 3 Then
+                    ElseIf ouiMail.BodyFormat = Outlook.OlBodyFormat.olFormatRichText Then
                         strMailBody = GetHTMLBodyFromRTFMail(ouiMail, strCaseID, dicAttachments)
                         If strMailBody <> "" Then
                             strNewBodyToAdd = ExtractDataFromHTML(strMailBody)
@@ -278,8 +274,6 @@ get_text_from_outlook_item:
 
                     strNewBodyToAdd = InsertNewReplyBodyToCaseBody(strThreadHeader, strNewBodyToAdd)
 
-                    blnHasAttachments = True
-
                     'This can save a lot of time instead of waiting for the incoming email to hit the 
                     'server. Lets search for the attachments that we know are on the email.
                     ExtractAttachmentFilesFromOutlookItemToDictionary(ouiMail, strCaseID, dicAttachments)
@@ -324,10 +318,8 @@ ErrorHandler:
         Dim objHTMLBodyCNVP As New cNameValuePair
         Dim objResolvedCNVP As cNameValuePair = Nothing
         Dim objResolvedDateCNVP As cNameValuePair = Nothing
-        Dim strDisplayName As String
         Dim strSharePointEntryURL As String
-        Dim objCNVP As cNameValuePair
-        Dim strNotificationCaseNumber As Long
+        Dim lngNotificationCaseNumber As Long
 
         On Error GoTo ErrorHandler
 
@@ -355,7 +347,6 @@ ErrorHandler:
             End If
         End If
 
-        strSharePointEntryURL = ""
         strSharePointEntryURL = mSharePoint.UpdateCaseBodyInSharePoint(strID, objHTMLBodyCNVP, objResolvedCNVP, dicAttachments, objResolvedDateCNVP)
 
         If strSharePointEntryURL <> "" Then
@@ -365,8 +356,8 @@ ErrorHandler:
 
                     SendEmailNotificationOnReplyReceived(strID)
 
-                    strNotificationCaseNumber = "2000" & strID
-                    subSendMessage(CInt(strNotificationCaseNumber))
+                    lngNotificationCaseNumber = strUpdatedItemToken & strID
+                    subSendMessage(CInt(lngNotificationCaseNumber))
                 End If
             End If
         End If
@@ -397,7 +388,7 @@ ErrorHandler:
     Public Function GetEmailThreadHeader( _
     ByVal strSender As String, _
     ByVal strRecipient As String, _
-    ByVal strDate As Date, _
+    ByVal dateOfEntry As Date, _
     ByVal Entry As EmailThreadEntries, _
     Optional ByVal strAutomatedMessage As String = "", _
     Optional ByVal MailEntryID As String = "") As String
@@ -422,7 +413,7 @@ ErrorHandler:
 
         ElseIf Entry = EmailThreadEntries.Automated_Message Then
 
-            If strAutomatedMessage = "New Ticket Availiability Sent to" Then
+            If strAutomatedMessage = NOTIFY_USERS_ON_NEW_TICKET_HEADING Then
                 strHeading = strAutomatedMessage & " <b>" & objClientSettings.strNotifyTheseUsersOnNewTicket & "</b>"
             Else
                 strHeading = strAutomatedMessage & " <b>" & strRecipient & "</b>"
@@ -450,7 +441,7 @@ ErrorHandler:
             "<TABLE bgcolor=""" & strBGStyle & """ border=""0"" width=""100%"">" & vbCrLf & _
             "<TR>" & vbCrLf & _
             "<TD><font color=""" & strTextStyle & """ face=""Tahoma"" style=""font-size: 9pt"">" & _
-            "<b>" & FormatDateTime(strDate, vbGeneralDate) & "</b> - " & _
+            "<b>" & FormatDateTime(dateOfEntry, vbGeneralDate) & "</b> - " & _
             strHeading & _
             "</font></TD>" & vbCrLf & _
             "</TR>" & vbCrLf & _
@@ -492,7 +483,6 @@ ErrorHandler:
         Dim objDiv As mshtml.IHTMLElement
         Dim colHTMLElement As mshtml.IHTMLElementCollection
         objDoc = New mshtml.HTMLDocument
-        Dim strPreviousBorderColor As String
 
 
         objDoc.Write(strHTMLBody)
@@ -551,26 +541,26 @@ ErrorHandler:
     Private Sub ExcludeAllAfterElement( _
     ByRef objDoc As Object, ByRef objElement As Object)
 
-        Dim mrkstFrom As mshtml.IMarkupPointer = Nothing
-        Dim mrkCont As mshtml.IMarkupContainer
-        Dim mrkstTo As mshtml.IMarkupPointer = Nothing
-        Dim mrkService As mshtml.IMarkupServices
+        Dim objMarkupFrom As mshtml.IMarkupPointer = Nothing
+        Dim objMarkupContainer As mshtml.IMarkupContainer
+        Dim objMarkupTo As mshtml.IMarkupPointer = Nothing
+        Dim objMarkupServices As mshtml.IMarkupServices
 
-        mrkService = objDoc
-        mrkCont = objDoc
+        objMarkupServices = objDoc
+        objMarkupContainer = objDoc
 
-        mrkService.CreateMarkupPointer(mrkstFrom)
-        mrkService.CreateMarkupPointer(mrkstTo)
+        objMarkupServices.CreateMarkupPointer(objMarkupFrom)
+        objMarkupServices.CreateMarkupPointer(objMarkupTo)
 
-        mrkstFrom.MoveAdjacentToElement(objElement, mshtml._ELEMENT_ADJACENCY.ELEM_ADJ_BeforeBegin)
-        mrkstTo.MoveToContainer(mrkCont, 0)
+        objMarkupFrom.MoveAdjacentToElement(objElement, mshtml._ELEMENT_ADJACENCY.ELEM_ADJ_BeforeBegin)
+        objMarkupTo.MoveToContainer(objMarkupContainer, 0)
 
-        mrkService.remove(mrkstFrom, mrkstTo)
+        objMarkupServices.remove(objMarkupFrom, objMarkupTo)
 
-        mrkstFrom = Nothing
-        mrkstTo = Nothing
-        mrkCont = Nothing
-        mrkService = Nothing
+        objMarkupFrom = Nothing
+        objMarkupTo = Nothing
+        objMarkupContainer = Nothing
+        objMarkupServices = Nothing
     End Sub
 
     Private Function IsHTMLEmpty(ByVal strHTML As String) As Boolean
@@ -626,26 +616,26 @@ ErrorHandler:
 
         Dim lngEnd As Integer
         Dim lngStart As Integer
-        Dim strHTMLDOC_TOP As String
+        Dim strHTMLDocUpper As String
         Dim strBody As String
 
         If Len(strHTMLDoc) > 2 Then
 
 
-            strHTMLDOC_TOP = UCase(strHTMLDoc)
+            strHTMLDocUpper = UCase(strHTMLDoc)
 
-            lngStart = InStr(1, strHTMLDOC_TOP, "<BODY")
+            lngStart = InStr(1, strHTMLDocUpper, "<BODY")
 
             If lngStart = 0 Then
                 fncGetBodyWithout_HTML_HEAD_BODY = strHTMLDoc
                 Exit Function
             End If
 
-            lngStart = InStr(lngStart, strHTMLDOC_TOP, ">")
-            lngEnd = InStr(lngStart, strHTMLDOC_TOP, "</BODY>")
+            lngStart = InStr(lngStart, strHTMLDocUpper, ">")
+            lngEnd = InStr(lngStart, strHTMLDocUpper, "</BODY>")
 
             If lngEnd = 0 Then
-                lngEnd = Len(strHTMLDOC_TOP) + 1
+                lngEnd = Len(strHTMLDocUpper) + 1
             End If
 
 
@@ -674,10 +664,8 @@ ErrorHandler:
         Dim strCaseBodyTop As String
         Dim strCaseBodyBottom As String
         Dim lngStart As Integer
-        Dim lngEnd As Integer
         Dim strCaseBodyUpper As String
 
-        Dim strNewline As String = vbCrLf
 
         On Error GoTo ErrorHandler
 
@@ -686,7 +674,7 @@ ErrorHandler:
         lngStart = InStr(1, strCaseBodyUpper, "<BODY")
 
         If lngStart = 0 Then
-            InsertNewReplyBodyToCaseBody = strReplyBody & strNewline & strCaseBody
+            InsertNewReplyBodyToCaseBody = strReplyBody & vbCrLf & strCaseBody
             Exit Function
         End If
 
@@ -697,9 +685,9 @@ ErrorHandler:
         strCaseBodyBottom = Right(strCaseBody, Len(strCaseBody) - lngStart)
 
         If strCaseBodyTop <> "" And strCaseBodyBottom <> "" Then
-            strNewBody = strCaseBodyTop & strNewline & strReplyBody & strNewline & strCaseBodyBottom
+            strNewBody = strCaseBodyTop & vbCrLf & strReplyBody & vbCrLf & strCaseBodyBottom
         Else
-            strNewBody = strReplyBody & strNewline & strCaseBody
+            strNewBody = strReplyBody & vbCrLf & strCaseBody
         End If
 
         Return strNewBody
@@ -717,7 +705,6 @@ ErrorHandler:
         Dim lngEnd As Long
         Dim strCaseBodyUpper As String
 
-        Dim strNewline As String = vbCrLf
 
         On Error GoTo ErrorHandler
 
@@ -726,7 +713,7 @@ ErrorHandler:
         lngEnd = InStrRev(strCaseBodyUpper, "</BODY>")
 
         If lngEnd = 0 Or Len(strCaseBodyUpper) - lngEnd > 20 Then
-            InsertNewReplyBodyToCaseBodyEnd = strCaseBody & strNewline & strReplyBody
+            InsertNewReplyBodyToCaseBodyEnd = strCaseBody & vbCrLf & strReplyBody
             Exit Function
         End If
 
@@ -736,9 +723,9 @@ ErrorHandler:
         strCaseBodyBottom = Right(strCaseBody, Len(strCaseBody) - lngEnd + 1)
 
         If strCaseBodyTop <> "" And strCaseBodyBottom <> "" Then
-            strNewBody = strCaseBodyTop & strNewline & strReplyBody & strNewline & strCaseBodyBottom
+            strNewBody = strCaseBodyTop & vbCrLf & strReplyBody & vbCrLf & strCaseBodyBottom
         Else
-            strNewBody = strCaseBody & strNewline & strReplyBody
+            strNewBody = strCaseBody & vbCrLf & strReplyBody
         End If
 
         Return strNewBody
@@ -753,7 +740,6 @@ ErrorHandler:
 
 #Region " Images "
     Public Function IsValidImage(ByVal strFileName As String) As Boolean
-        Dim strFileExt As String
 
         On Error Resume Next
 

@@ -31,7 +31,7 @@ ErrorHandler:
     ''' Otherwise the name is returned as is. With no entries, or no match, the result is Nothing
     ''' rather than "".
     ''' </summary>
-    public Function GetOutlookField(ByVal strSharePointField As String) As String
+    Public Function GetOutlookField(ByVal strSharePointField As String) As String
         Dim mData As cMapping
         On Error GoTo ErrorHandler
         For Each mData In Me.dicList.Values
@@ -84,8 +84,7 @@ ErrorHandler:
         Dim arrTemp As Object
         Dim mData As Object
         Dim mDetail As cMapping
-        Dim intCount As Long
-        Dim strDetail As Object
+        Dim arrDetail As Object
         On Error GoTo ErrorHandler
         Me.dicList = New Dictionary(Of String, cMapping)
         If Trim(strFieldMappings) = "" Then
@@ -94,16 +93,14 @@ ErrorHandler:
         ' The format is "Outlook;SharePoint" pairs joined by ":", for example
         ' "Subject;Title:From;Caller" gives two entries. Field names must not contain ":" or ";".
         arrTemp = Split(strFieldMappings, ":")
-        intCount = 0
         For Each mData In arrTemp
-            intCount = intCount + 1
-            ' A pair without ";" makes strDetail(1) fail. The handler then ends the load, and
+            ' A pair without ";" makes arrDetail(1) fail. The handler then ends the load, and
             ' pairs read so far are kept.
-            strDetail = Split(mData, ";")
+            arrDetail = Split(mData, ";")
             mDetail = New cMapping()
             With mDetail
-                .OutlookField = strDetail(0)
-                .SharePointField = strDetail(1)
+                .OutlookField = arrDetail(0)
+                .SharePointField = arrDetail(1)
             End With
             ' For a duplicate Outlook field, the first pair wins.
             If Not Me.dicList.ContainsKey(mDetail.OutlookField) Then
@@ -292,9 +289,7 @@ ErrorHandler:
     ''' </summary>
     Public Function GetCommonConfigureListFromKey(ByVal strKey As String) As cConfiguredList
         On Error GoTo ErrorHandler
-        Dim objList As cConfiguredList = Nothing
-        objList = GetConfigureObjectFromDictionary(strKey, Me.objConfiguredListsMail)
-        GetCommonConfigureListFromKey = objList
+        GetCommonConfigureListFromKey = GetConfigureObjectFromDictionary(strKey, Me.objConfiguredListsMail)
         Exit Function
 ErrorHandler:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "ClientSettings.GetCommonConfigureListFromKey")
@@ -360,13 +355,13 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Select Case TemplateDisplayName
             Case mNotifications.PRO_MESSAGETEMPLATE_DISPLAY(0)
-                TemplateName = "NotifyCallerOnNewTicket"
+                TemplateName = NOTIFY_CALLER_ON_NEW_TICKET
             Case mNotifications.PRO_MESSAGETEMPLATE_DISPLAY(1)
-                TemplateName = "NotifyTechnicianOnTicketAssignment"
+                TemplateName = NOTIFY_TECHNICIAN_ON_TICKET_ASSIGNMENT
             Case mNotifications.PRO_MESSAGETEMPLATE_DISPLAY(2)
-                TemplateName = "NotifyTechnicianOnReplyReceived"
+                TemplateName = NOTIFY_TECHNICIAN_ON_REPLY_RECEIVED
             Case mNotifications.PRO_MESSAGETEMPLATE_DISPLAY(3)
-                TemplateName = "NotifyUsersOnNewTicket"
+                TemplateName = NOTIFY_USERS_ON_NEW_TICKET
             Case Else
                 TemplateName = TemplateDisplayName
         End Select
@@ -384,11 +379,9 @@ ErrorHandler:
         ' Records are joined by ":" and each is split again on ";" in cMessageTemplate.FromString.
         ' So EncodeValue output must contain neither character for the round trip to hold.
         Dim arrTemp As Object = Split(strData, ":")
-        Dim intCount As Long = 0
         Dim mData As Object
         Dim mChildData As cMessageTemplate
         For Each mData In arrTemp
-            intCount = intCount + 1
             mChildData = New cMessageTemplate()
             mChildData.FromString(mData)
             ' For a duplicate name, the first record wins.
@@ -410,7 +403,6 @@ ErrorHandler:
         Dim mData As cMessageTemplate
         Dim strTemp As String
         Dim strData As String = ""
-        On Error GoTo ErrorHandler
         If Me.dicList.Count > 0 Then
             For Each mData In Me.dicList.Values
                 If Not mData Is Nothing Then

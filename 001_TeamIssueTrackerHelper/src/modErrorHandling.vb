@@ -8,10 +8,7 @@ Public Module modErrorHandling
     ''' </summary>
     Private fErrorReport As New frmErrorReport
     Public Function fileVersionLong() As Long
-        Dim sVersion As String
-
-        sVersion = Replace(Application.ProductVersion, ".", "")
-        fileVersionLong = CLng(sVersion)
+        fileVersionLong = CLng(Replace(Application.ProductVersion, ".", ""))
 
     End Function
 
@@ -117,7 +114,7 @@ ErrorHandler:
 
             If Err.Number Then
 
-                MsgBox("Failed to send error email using MS Outlook!", 16, "Team Issue Tracker Helper")
+                MsgBox("Failed to send error email using MS Outlook!", MsgBoxStyle.Critical, "Team Issue Tracker Helper")
             End If
             Err.Clear()
         End If
