@@ -16,14 +16,11 @@ Public Class frmCustomLists
         On Error GoTo HandleEr
 
         Dim i As Integer
-        Dim objVal As Object
 
         ' Only column 1 is cleared, and only up to the last row that holds data.
         For i = 1 To fps.DataRowCnt
             With fps
-                objVal = vbNullString
-                objVal = ""
-                .SetText(1, i, objVal)
+                .SetText(1, i, "")
             End With
         Next i
         Exit Sub
@@ -61,9 +58,9 @@ HandleEr:
 #Region "Common Methods"
     Public Sub subResizeSpreadSheets()
         Dim i As Integer
-        Dim l As Long
+        Dim lngVisibleColumns As Long
 
-        l = 0
+        lngVisibleColumns = 0
         On Error Resume Next
 
         With Me
@@ -71,7 +68,7 @@ HandleEr:
                 For i = 1 To fps.MaxCols
                     fps.Col = i
                     If fps.ColHidden = False Then
-                        l = l + 1
+                        lngVisibleColumns = lngVisibleColumns + 1
                     End If
                 Next
                 For i = 1 To fps.MaxCols
@@ -80,7 +77,7 @@ HandleEr:
                         ' Each visible column gets an equal share of the grid width, before the
                         ' scaling by 10. For example, a width of 600 with 2 visible columns gives
                         ' 300 each. The width is only divided when at least one column is visible.
-                        fps.ColWidth(i) = fps.Width / l * 10
+                        fps.ColWidth(i) = fps.Width / lngVisibleColumns * 10
                     End If
                 Next
             End If

@@ -4,11 +4,11 @@ Imports TeamIssueTrackerHelper.mCommonCodes
 Public Class frmListManager
 
     ''' <summary>
-    ''' Reacts only to key code 46 (Delete) and removes every row in the selected block.
+    ''' Reacts only to the Delete key and removes every row in the selected block.
     ''' </summary>
     Private Sub DeleteRows(ByVal KeyCode As Integer, ByVal FPS As AxFPUSpreadADO.AxfpSpread)
         On Error GoTo PROC_ERR
-        If KeyCode = 46 Then
+        If KeyCode = Keys.Delete Then
             Dim lngRows As Integer
             lngRows = FPS.SelBlockRow2 - FPS.SelBlockRow + 1
             If lngRows > 0 Then FPS.DeleteRows(FPS.SelBlockRow, lngRows)

@@ -18,12 +18,12 @@ Const SS_BDM_CURRENT_ROW As Integer = &H4
 
 
     ''' <summary>
-    ''' Reacts only to key code 46 (Delete) and removes every row in the selected block, e.g. rows 3
+    ''' Reacts only to the Delete key and removes every row in the selected block, e.g. rows 3
     ''' to 5 gives 5 - 3 + 1 = 3 rows.
     ''' </summary>
     Private Sub DeleteRows(ByVal KeyCode As Integer, ByRef FPS As AxFPUSpreadADO.AxfpSpread)
         On Error GoTo PROC_ERR
-        If KeyCode = 46 Then
+        If KeyCode = Keys.Delete Then
             Dim lngRows As Integer
             lngRows = FPS.SelBlockRow2 - FPS.SelBlockRow + 1
             If lngRows > 0 Then FPS.DeleteRows(FPS.SelBlockRow, lngRows)
@@ -122,7 +122,7 @@ PROC_ERR:
     End Sub
 
 
-    Private Sub frmListManager_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmListStatuses_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         subSetCaptions()
     End Sub
 

@@ -1,7 +1,6 @@
 Imports TeamIssueTrackerHelper
 Imports TeamIssueTrackerHelper.mVariables
 Public Class frmManagerSettings
-    Dim blnTechnicianListChanged As Boolean
     Public objControl As Object
     Public IsSaved As Boolean
 
@@ -12,8 +11,6 @@ Public Class frmManagerSettings
     Private Sub subSetSetupControl()
         On Error GoTo PROC_ERR
 
-        Dim strCaptionText As String
-        strCaptionText = ""
         Select Case iAdminSections
             Case eAdminSections.SharePointSettingsList
                 Me.Text = "Team Settings : Helpdesk Data Source"

@@ -86,7 +86,7 @@ Public Class frmTemplates
         '   Returns      : None
         '   Purpose      :   Function that will Read the Semicolon Delimited list of Keywords in strKeywords
         '                    and Fill the fpsTags Spread Item with those Words
-        Dim i, intNoOfItems, intNoOfItemsDscr As Integer
+        Dim i, intNoOfItems As Integer
         Dim vArrDscr, vArrData As Object
         On Error GoTo PROC_ERR
 
@@ -107,7 +107,6 @@ Public Class frmTemplates
             'Read and add the Descriptions of the Keywords Values from strKeywordsDescription
             vArrDscr = Split(strKeywordsDescription, vbNewLine)
 
-            intNoOfItemsDscr = UBound(vArrDscr)
             fpsTags.Col = 1
             For i = LBound(vArrData) To UBound(vArrData)
                 'Add the Keywords into the Col1 of the Spread
@@ -143,77 +142,49 @@ PROC_ERR:
         '#   Returns      : None
         '#   Purpose      : Event that will be fired when a selection is made, it will Load the Template based on the New Template Selected
         Dim strText As String
-        Dim intTemplateIndex As Integer = 1
-
-        intTemplateIndex = 2
 
         On Error GoTo PROC_ERR
 
-        intTemplateIndex = 3
         ' Write the editor's contents back to the template that was showing before this selection.
         ' This must run before the subject is cleared and the new HTML is loaded, or those edits
         ' are lost.
         subSaveTemplate(HTMLEditor.Tag)
 
 
-        intTemplateIndex = 4
         txtSubject.Enabled = True
 
         'Clear Subject
-        intTemplateIndex = 5
         txtSubject.Text = ""
 
-        intTemplateIndex = 6
         Select Case cmbTemplate.SelectedIndex
             Case 0
-                ' intTemplateIndex only marks how far the method got.
-                intTemplateIndex = 7
                 EnabledFullConstant(1)
-                intTemplateIndex = 8
                 txtSubject.Text = tmpMessageTemplates.GetValue("NotifyCallerOnNewTicketSubject")
-                intTemplateIndex = 9
             Case 1
-                intTemplateIndex = 10
                 EnabledFullConstant(1)
-                intTemplateIndex = 11
                 txtSubject.Text = tmpMessageTemplates.GetValue("NotifyTechnicianOnTicketAssignmentSubject")
-                intTemplateIndex = 12
             Case 2
-                intTemplateIndex = 13
                 EnabledFullConstant(2)
-                intTemplateIndex = 14
                 txtSubject.Text = tmpMessageTemplates.GetValue("NotifyTechnicianOnReplyReceivedSubject")
-                intTemplateIndex = 15
             Case 3
-                intTemplateIndex = 16
                 EnabledFullConstant(2)
-                intTemplateIndex = 17
                 txtSubject.Text = tmpMessageTemplates.GetValue("NotifyUsersOnNewTicketSubject")
-                intTemplateIndex = 18
-            Case Else
-                intTemplateIndex = 19
         End Select
 
-        intTemplateIndex = 20
         ' SelectedIndex must be a valid index into PRO_MESSAGETEMPLATE_DISPLAY. Any other value
         ' raises an error and goes to PROC_ERR.
         strText = tmpMessageTemplates.GetValue(PRO_MESSAGETEMPLATE_DISPLAY(cmbTemplate.SelectedIndex))
-        intTemplateIndex = 21
 
         HTMLEditor.HTML = strText
-        intTemplateIndex = 22
         HTMLEditor.Visible = True
 
-        intTemplateIndex = 23
         ' Record which template now fills the editor. Both the next selection change and
         ' SaveGlobalSettings use this index to decide where the edits are written. If loading
         ' fails before this line, the previous index stays.
         HTMLEditor.Tag = cmbTemplate.SelectedIndex
-        intTemplateIndex = 24
 
         Exit Sub
 PROC_ERR:
-        intTemplateIndex = 25
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "fTemplates.lstTemplates.Click")
     End Sub
 
@@ -310,19 +281,16 @@ PROC_ERR:
 
         'Save the Templates
         subSaveTemplate(HTMLEditor.Tag)
-        ' Reached only if the save of the open template did not raise an error.
-        Dim bSave As Boolean = True
 
         'Move the Templates From the Temp Variable to the Actual Global Variable
         objTeamSettings.MessageTemplates = tmpMessageTemplates
 
         objTeamSettings.SaveGlobalSettings(mVariables.DBAction.con_INSERTORUPDATE)
-        Return bSave
+        Return True
 
 PROC_ERR:
         subGlobalErrorHandler(Err.Description, Err.Number, Erl, "SaveGlobalSettings")
-        bSave = False
-        Return bSave
+        Return False
     End Function
     Public Sub subSaveTemplate(ByVal strTemplate As String)
         'Save the Template

@@ -7,21 +7,14 @@ Module modErrorHandling
     Private fErrorReport As New frmErrorReport
 
     Function fileVersionLong() As Long
-        Dim fileVersion As Long
-
-        fileVersion = Replace(Application.ProductVersion, ".", "")
-        fileVersionLong = fileVersion
+        fileVersionLong = Replace(Application.ProductVersion, ".", "")
 
     End Function
 
 
     Function fncAppVersion() As String
 
-        Dim Temp As String
-
-        Temp = Application.ProductVersion
-
-        fncAppVersion = Temp
+        fncAppVersion = Application.ProductVersion
 
     End Function
 

@@ -41,11 +41,8 @@ Err_Handler:
 
         Dim blnOK As Boolean
         Dim strFields As String
-        Dim strQueryOptions As String = ""
 
         Dim strQuery As String = ""
-        Dim strMsg As String = ""
-        Dim lngTickets As Long
 
         lblWarning.Visible = False
         ' The view is cleared before connecting, so a failed connection leaves it empty.
@@ -71,10 +68,8 @@ Err_Handler:
 
                 Dim xmlTickets As System.Xml.XmlNode = objSharePoint.GetListItems(strFields, strQuery)
 
-                ' Rows are read from the second child node of the returned XML. Each row counts
-                ' toward lngTickets even when it has no attributes.
+                ' Rows are read from the second child node of the returned XML.
                 For Each aNode As Xml.XmlNode In xmlTickets.ChildNodes(1).ChildNodes
-                    lngTickets = lngTickets + 1
                     If Not (aNode.Attributes Is Nothing) Then
 
                         On Error GoTo Err_Handler
@@ -127,8 +122,6 @@ Err_Handler:
     End Sub
 
     Private Sub ShowTicketItemsInListView()
-        Dim strURL As String = ""
-
         Dim aConfiguredList As cConfiguredList = Nothing
         On Error GoTo Err_Handler
 
@@ -141,14 +134,11 @@ Err_Handler:
         Dim strSelText As String = cboLists.Text
         If (strSelText <> "") Then
 
-            Dim strSelectedText As String = (strSelText)
-
-
             For Each aConfiguredList In objClientSettings.objConfiguredListsMail.DicList.Values
 
                 Dim strText As String = aConfiguredList.ListName & " (" & aConfiguredList.ListSiteURL & ")"
 
-                If (strText = strSelectedText) Then
+                If (strText = strSelText) Then
                     objSelectedConfigureList = aConfiguredList
                     Exit For
 
