@@ -50,25 +50,25 @@ ErrHandl:
     ''' </summary>
     Public Sub FromString(ByVal StringToParse As String)
 1:      Dim varSplit As Object
-2:      Dim objFF As cOutlookField
+2:      Dim objField As cOutlookField
 3:      Dim varItem As Object
 4:      On Error GoTo ErrHandl
 6:      Dim varTmp = Split(StringToParse, ":")
 7:      For Each varItem In varTmp
 8:          varSplit = Split(CStr(varItem), ";")
-9:          objFF = New cOutlookField
-10:         With objFF
+9:          objField = New cOutlookField
+10:         With objField
 11:             .FieldName = CStr(varSplit(0))
 12:             On Error Resume Next
 13:             .FieldType = CLng(varSplit(1))
 14:             .SharePointField = CStr(varSplit(2))
 15:             Err.Clear()
 16:         End With
-17:         If Not dicList.ContainsKey(objFF.FieldName) Then
-18:             dicList.Add(objFF.FieldName, objFF)
+17:         If Not dicList.ContainsKey(objField.FieldName) Then
+18:             dicList.Add(objField.FieldName, objField)
 19:         End If
 20:     Next
-21:     objFF = Nothing
+21:     objField = Nothing
 
 22:     Exit Sub
 ErrHandl:
@@ -150,20 +150,20 @@ Public Class cProblemTypes
     ''' </summary>
     Public Sub FromString(ByVal StringToParse As String)
 1:      Dim varItem, varSplit As Object
-2:      Dim objF As cProblemType
+2:      Dim objProblemType As cProblemType
 4:      On Error Resume Next
 
 5:      Dim varTmp = Split(StringToParse, ":")
 
 6:      For Each varItem In varTmp
 7:          varSplit = Split(CStr(varItem), ";")
-8:          objF = New cProblemType
-9:          With objF
+8:          objProblemType = New cProblemType
+9:          With objProblemType
 10:             .ProblemType = CStr(varSplit(0))
 11:             .ProblemCategory = CStr(varSplit(1))
 12:         End With
-13:         If Not dicList.ContainsKey(objF.ProblemType & objF.ProblemCategory) Then
-14:             dicList.Add(objF.ProblemType & objF.ProblemCategory, objF)
+13:         If Not dicList.ContainsKey(objProblemType.ProblemType & objProblemType.ProblemCategory) Then
+14:             dicList.Add(objProblemType.ProblemType & objProblemType.ProblemCategory, objProblemType)
 15:         End If
 16:     Next
 
@@ -259,20 +259,20 @@ ErrHandl:
     Public Sub FromArray(ByVal varArray As Object)
 1:      Dim objItem As cProblemType
 2:      Dim intI As Integer
-3:      Dim strName, strValue As String
+3:      Dim strProblemCategory, strProblemType As String
 6:      On Error GoTo ErrHandl
 
 7:      For intI = 0 To UBound(varArray)
-8:          strValue = CStr(varArray(intI, 0))
-9:          strName = CStr(varArray(intI, 1))
-10:         If strValue <> "" Then
-11:             If Not dicList.ContainsKey(strValue & strName) Then
+8:          strProblemType = CStr(varArray(intI, 0))
+9:          strProblemCategory = CStr(varArray(intI, 1))
+10:         If strProblemType <> "" Then
+11:             If Not dicList.ContainsKey(strProblemType & strProblemCategory) Then
 12:                 objItem = New cProblemType
 13:                 With objItem
-14:                     .ProblemType = strValue
-15:                     .ProblemCategory = strName
+14:                     .ProblemType = strProblemType
+15:                     .ProblemCategory = strProblemCategory
 16:                 End With
-17:                 dicList.Add(strValue & strName, objItem)
+17:                 dicList.Add(strProblemType & strProblemCategory, objItem)
 18:             End If
 19:         End If
 20:     Next

@@ -101,7 +101,7 @@ ErrHandler:
         '7.20.39         Initial Development
         '*************************************************************************
 
-        Dim i As Object
+        Dim varItem As Object
         Dim ListItemArray As Object
         Dim ThisItemArray As Object
         Dim cfg As cConfiguredList
@@ -111,11 +111,11 @@ ErrHandler:
 
         ListItemArray = Split(StringToParse, "#SEP#")
 
-        For Each i In ListItemArray
+        For Each varItem In ListItemArray
             ' Each item is site|name|GUID|prefix|fields, in the order ToStringValues writes it. An
             ' item with fewer than five parts raises an error, and the handler runs with the items
             ' already added kept.
-            ThisItemArray = Split(CStr(i), "|")
+            ThisItemArray = Split(CStr(varItem), "|")
 
             cfg = New cConfiguredList
 

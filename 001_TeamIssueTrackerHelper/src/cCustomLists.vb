@@ -43,12 +43,10 @@ ErrHandler:
         '*************************************************************************
 
         Dim SingleItem As cSingleList
-        Dim SingleItemString As String = ""
         Dim ListItemArray As Object
         Dim SingleItemArray As Object
         Dim Item As Object
         Dim Key As String
-        Dim itmNewList As cConfiguredList
 
         On Error GoTo ErrHandler
 
@@ -66,9 +64,7 @@ ErrHandler:
                 Key = .ListName
                 ' An item with no ";" raises an error here, and the handler runs with the lists
                 ' already added kept.
-                SingleItemString = SingleItemArray(1)
-
-                Call SingleItem.FromString(SingleItemString)
+                Call SingleItem.FromString(SingleItemArray(1))
             End With
 
             ' The dictionary is not cleared first, so loading adds to the existing lists. A
@@ -77,8 +73,6 @@ ErrHandler:
                 DicList.Add(Key, SingleItem)
             End If
         Next
-
-        itmNewList = Nothing
 
         Exit Sub
 ErrHandler:

@@ -1,5 +1,6 @@
 Option Strict Off
 Option Explicit On
+Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports VB = Microsoft.VisualBasic
 ''' <summary>
 ''' Field names the add-in accepts, their data type names and the choice values offered for each
@@ -89,49 +90,49 @@ IsDateFieldOutlookInternal_Error:
 
         Select Case intCode
 
-            Case 14
+            Case Outlook.OlUserPropertyType.olCurrency
                 GetDataType = "Currency"
 
-            Case 5
+            Case Outlook.OlUserPropertyType.olDateTime
                 GetDataType = "Date/Time"
 
-            Case 7
+            Case Outlook.OlUserPropertyType.olDuration
                 GetDataType = "Duration"
 
-            Case 18
+            Case Outlook.OlUserPropertyType.olFormula
                 GetDataType = "Formula"
 
-            Case 11
+            Case Outlook.OlUserPropertyType.olKeywords
                 GetDataType = "Keywords"
 
-            Case 3
+            Case Outlook.OlUserPropertyType.olNumber
                 GetDataType = "Numeric"
 
-            Case 0
+            Case Outlook.OlUserPropertyType.olOutlookInternal
                 GetDataType = "Outlook Internal"
 
-            Case 12
+            Case Outlook.OlUserPropertyType.olPercent
                 GetDataType = "Percent"
 
-            Case 1
+            Case Outlook.OlUserPropertyType.olText
                 GetDataType = "Text"
 
-            Case 6
+            Case Outlook.OlUserPropertyType.olYesNo
                 GetDataType = "Yes/No"
 
-            Case 19
+            Case Outlook.OlUserPropertyType.olCombination
                 GetDataType = "Combination"
 
-            Case 1000000
+            Case NOTE_TYPE
                 GetDataType = "Note"
 
-            Case 2000000
+            Case CHOICE_TYPE
                 GetDataType = "Choice"
 
-            Case 3000000
+            Case USER_TYPE
                 GetDataType = "User"
 
-            Case 20
+            Case Outlook.OlUserPropertyType.olInteger
                 GetDataType = "Integer"
 
 
@@ -146,7 +147,7 @@ IsDateFieldOutlookInternal_Error:
     ''' </summary>
     Function GetChoiceList(ByVal strOutlookField As String)
 
-        Dim arrFil As Object
+        Dim arrChoices As Object
         Dim blnAdded As Boolean
         Dim objSingleList As cSingleList
 
@@ -154,61 +155,61 @@ IsDateFieldOutlookInternal_Error:
         ' list.
         Select Case LCase(strOutlookField)
             Case "importance"
-                arrFil = Split("Normal|High|Low", "|")
+                arrChoices = Split("Normal|High|Low", "|")
 
             Case "flagstatus"
-                arrFil = Split("Complete|Marked|None", "|")
+                arrChoices = Split("Complete|Marked|None", "|")
 
             Case "flagicon"
-                arrFil = Split("Purple|Orange|Green|Yellow|Blue|Red|None", "|")
+                arrChoices = Split("Purple|Orange|Green|Yellow|Blue|Red|None", "|")
 
             Case "sensitivity"
-                arrFil = Split("Personal|Private|Confidential|Normal", "|")
+                arrChoices = Split("Personal|Private|Confidential|Normal", "|")
 
             Case "bodyformat"
-                arrFil = Split("Plain|HTML|Rich Text|Unspecified", "|")
+                arrChoices = Split("Plain|HTML|Rich Text|Unspecified", "|")
 
             Case "busystatus"
-                arrFil = Split("Tentative|Busy|Out of Office|Free", "|")
+                arrChoices = Split("Tentative|Busy|Out of Office|Free", "|")
 
             Case "downloadstate"
-                arrFil = Split("Full Item|Header Only", "|")
+                arrChoices = Split("Full Item|Header Only", "|")
 
             Case "status"
-                arrFil = Split("In Progress|Completed|Waiting|Deferred|Not Started", "|")
+                arrChoices = Split("In Progress|Completed|Waiting|Deferred|Not Started", "|")
 
             Case "meetingstatus"
-                arrFil = Split("Meeting|Received|Canceled|Non-Meeting", "|")
+                arrChoices = Split("Meeting|Received|Canceled|Non-Meeting", "|")
 
             Case "netmeetingtype"
-                arrFil = Split("Net Show|Exchange Conferencing|Net Meeting", "|")
+                arrChoices = Split("Net Show|Exchange Conferencing|Net Meeting", "|")
 
             Case "gender"
-                arrFil = Split("Female|Male|Unspecified", "|")
+                arrChoices = Split("Female|Male|Unspecified", "|")
 
             Case "selectedmailingaddress"
-                arrFil = Split("Home|Business|Other|None", "|")
+                arrChoices = Split("Home|Business|Other|None", "|")
 
             Case "delegationstate"
-                arrFil = Split("Delegation Unknown|Delegation Accepted|Delegation Declined|Not Delegated", "|")
+                arrChoices = Split("Delegation Unknown|Delegation Accepted|Delegation Declined|Not Delegated", "|")
 
             Case "ownership"
-                arrFil = Split("Delegated Task|Own Task|New Task", "|")
+                arrChoices = Split("Delegated Task|Own Task|New Task", "|")
 
             Case "responsestatus"
-                arrFil = Split("Organized|Tentative|Accepted|Declined|Not Responded|None", "|")
+                arrChoices = Split("Organized|Tentative|Accepted|Declined|Not Responded|None", "|")
 
             Case "recurrencestate"
-                arrFil = Split("Appointment Occurrence|Appointment Master|Appointment Exception|Appointment Not Recurring|None", "|")
+                arrChoices = Split("Appointment Occurrence|Appointment Master|Appointment Exception|Appointment Not Recurring|None", "|")
 
             Case "problemcategory"
-                arrFil = objTeamSettings.dicProblemCategories.ToArray
+                arrChoices = objTeamSettings.dicProblemCategories.ToArray
 
             Case "problemtype"
-                arrFil = objTeamSettings.dicProblemTypes.ToSingleArray
+                arrChoices = objTeamSettings.dicProblemTypes.ToSingleArray
 
             Case "problemstatus"
-                arrFil = objTeamSettings.dicProblemStatuses.ToArray
+                arrChoices = objTeamSettings.dicProblemStatuses.ToArray
 
             Case Else
 
@@ -220,7 +221,7 @@ IsDateFieldOutlookInternal_Error:
                     ' "Priority".
                     If LCase(strOutlookField) = LCase("CL_" & objSingleList.ListName) Then
 
-                        arrFil = objSingleList.ToArray
+                        arrChoices = objSingleList.ToArray
                         blnAdded = True
                         ' If two list names differ only in case, the first matching list wins.
                         Exit For
@@ -236,7 +237,7 @@ IsDateFieldOutlookInternal_Error:
                 End If
         End Select
 
-        GetChoiceList = arrFil
+        GetChoiceList = arrChoices
 
 
     End Function
