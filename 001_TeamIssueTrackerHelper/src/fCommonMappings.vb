@@ -24,14 +24,9 @@ Public Class fCommonMappings
     Private Sub ResetGrids()
         On Error GoTo ErrorHandler
         Dim intRowCounter As Integer
-        Dim obj As Object
         ' Clears only column 3, keeping the Outlook field and data type columns.
         For intRowCounter = 1 To FPS.DataRowCnt
-            With FPS
-                obj = Nothing
-                obj = ""
-                Call FPS.SetText(3, intRowCounter, obj)
-            End With
+            Call FPS.SetText(3, intRowCounter, "")
         Next
         Exit Sub
 ErrorHandler:
@@ -43,13 +38,11 @@ ErrorHandler:
     ''' set before it: False before the fields were read, True after.
     ''' </summary>
     Private Function LoadSPList(ByVal strURL As String, ByVal strListName As String, ByVal strListGUID As String, Optional ByVal blnReload As Boolean = False) As Boolean
-        Dim dicTemp As New Dictionary(Of String, XmlNode)
-        Dim blnFound As Boolean
+        Dim dicTemp As Dictionary(Of String, XmlNode)
         Dim strListRef As String
         Dim blnSPConnect As Boolean
         Dim xFieldNode As XmlNode
         Dim objField As cSharePointField
-        Dim objAttrib As Object
 
         blnSPConnect = True
 
@@ -118,7 +111,6 @@ ErrorHandler:
         End If
         dicTemp.Clear()
         dicTemp = Nothing
-        objAttrib = Nothing
         objField = Nothing
 
         Exit Function
@@ -135,7 +127,6 @@ ErrorHandler:
     Private Sub ApplyMappings(Optional ByVal blnReload As Boolean = False)
         'Used to apply the list of SharePoint fields to the field actions in the spreadsheet.
 
-        Dim objSelectedMappings As cMappings
         Dim lngRowCnt As Long
         Dim objDataType As Object
         Dim objOutlookField As Object
@@ -202,7 +193,6 @@ ErrorHandler:
         Dim objMap As cMapping
         Dim objSPFields As cSharePointField
         Dim lngRowCnt As Long
-        Dim objSharePointFieldName As Object
         Dim objOutlookName As Object
 
 
@@ -216,8 +206,7 @@ ErrorHandler:
                 If LCase(objOutlookName) = LCase(objMap.OutlookField) Then
                     If objListFields.dicList.ContainsKey(objMap.SharePointField) Then
                         objSPFields = objListFields.dicList.Item(objMap.SharePointField)
-                        objSharePointFieldName = objSPFields.Caption
-                        Call FPS.SetText(3, lngRowCnt, objSharePointFieldName)
+                        Call FPS.SetText(3, lngRowCnt, objSPFields.Caption)
 
                     End If
 
@@ -238,16 +227,14 @@ ErrorHandler:
     ''' </summary>
     Private Sub subSetupGrid()
         'set up the basic specreadsheet
-        Dim strOutlookField As String
         On Error GoTo ErrorHandler
 
-        strOutlookField = "Outlook Field"
         Me.Text = "Team Settings : Fields Mapping"
         With FPS
             .FontName = "Tahoma"
             .UnitType = UnitTypeConstants.UnitTypeTwips
             .MaxCols = 3
-            Call .SetText(1, 0, strOutlookField)
+            Call .SetText(1, 0, "Outlook Field")
             .Col = 1
             Call .SetText(2, 0, "Data Type")
             .Col = 2
@@ -296,23 +283,17 @@ ErrorHandler:
     ''' connecting fails or no ID comes back, and Nothing after an error.
     ''' </summary>
     Public Function LoadLookUpSharePointField(ByVal strReportID As String, ByVal strName As String, ByVal strvalue As String) As String
-        Dim strListURL As String
         Dim strListName As String
         Dim strListGUID As String
         Dim strListRef As String
         Dim blnSPConnect As Boolean
-        Dim objDoc As XmlDocument
         Dim objResults As XmlNode
-        Dim objChildNode As XmlNode
         Dim objAttrib As XmlAttribute
-        Dim blnSPUpdate As Boolean
-        Dim strReturn As String
         Dim strStatus As String
         Dim strXML As String
 
         strXML = ""
 
-        strReturn = ""
         strStatus = ""
         blnSPConnect = True
 
@@ -343,7 +324,7 @@ ErrorHandler:
             strXML = strXML & "</Method>"
             ' The values are escaped, apostrophes included, so only the quotes of the markup are
             ' swapped for double quotes.
-            strXML = Replace(strXML, "'", Chr(34))
+            strXML = Replace(strXML, "'", ControlChars.Quote)
 
             objResults = objSharePoint.UpdateListItems(strXML)
 
@@ -382,11 +363,9 @@ ErrorHandler:
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Dim lngRowCnt As Long
         Dim objMap As cMapping
-        Dim strOutlookName, strSharePointName As String
         Dim objSpreadSheetFields As Object
         Dim objSpreadSheetMappings As Object
         Dim strDuplicateFields, strUnMappedFields As String
-        Dim objCommonList As cConfiguredList
 
         On Error GoTo ErrorHandler
 
@@ -415,8 +394,7 @@ ErrorHandler:
                     .OutlookField = Trim(objSpreadSheetFields)
                     ' Column 3 shows field captions, so the caption is turned back into the
                     ' internal SharePoint name before it is stored.
-                    strSharePointName = objListFields.GetSharePointFieldName(Trim(objSpreadSheetMappings))
-                    .SharePointField = strSharePointName
+                    .SharePointField = objListFields.GetSharePointFieldName(Trim(objSpreadSheetMappings))
                 End With
 
                 If objMappings.dicList.ContainsKey(objMap.OutlookField) = False Then
@@ -512,11 +490,9 @@ ErrorHandler:
     ''' </summary>
     Public Function UnMappedFields(ByVal objMappings As cMappings) As String
         Dim objMap As cMapping
-        Dim blnFound As Boolean
         Dim strMissingFields As String
 
         On Error GoTo ErrorHandler
-        blnFound = True
         strMissingFields = ""
         If objMappings.dicList.ContainsKey("Subject") = False Then
             strMissingFields = "Subject"
@@ -654,10 +630,8 @@ ErrorHandler:
     ''' All configured lists are written together as one value under a single setting name.
     ''' </summary>
     Public Sub SaveConfiguredListsToSharePointSettings(ByVal intFolderMode As enDefaultFolderMode, ByVal CommonConfiguredLists As cConfiguredLists)
-        Dim strSettingName As String
         On Error GoTo ErrorHandler
-        strSettingName = "strTPS1"
-        objTeamSettings.SaveConfiguredList(strSettingName, CommonConfiguredLists.ToStringValues)
+        objTeamSettings.SaveConfiguredList("strTPS1", CommonConfiguredLists.ToStringValues)
 
         Exit Sub
 
@@ -666,10 +640,8 @@ ErrorHandler:
         Exit Sub
     End Sub
     Public Sub SaveConfiguredListsToRegistry(ByVal strSiteAndListPath As String, ByVal intFolderMode As enDefaultFolderMode, ByVal CommonConfiguredLists As cConfiguredLists)
-        Dim strSettingName As String
         On Error GoTo ErrorHandler
-        strSettingName = "ConfiguredListsMail"
-        Call WriteSettingToRegistry("", strSettingName, CommonConfiguredLists.ToStringValues)
+        Call WriteSettingToRegistry("", "ConfiguredListsMail", CommonConfiguredLists.ToStringValues)
 
         Exit Sub
 
@@ -689,7 +661,7 @@ ErrorHandler:
         Dim objOutlookFieldsName As Object
         Dim objSharePointField As Object
         Dim objOutlookDataType As Object
-        Dim objChoiceDataTypeName As Object
+        Dim objChoiceValues As Object
         Dim strSharePointChoiceField As String
 
         On Error GoTo ErrorHandler
@@ -709,8 +681,8 @@ ErrorHandler:
                     ' Column 3 holds the caption, so the internal name is looked up and both are
                     ' passed on.
                     strSharePointChoiceField = objListFields.GetSharePointFieldName(Trim(objSharePointField))
-                    objChoiceDataTypeName = GetChoiceList(objOutlookFieldsName)
-                    populateFieldsToChoiceFieldSP(tCaseListSiteURL, tCaseListName, tCaseListGUID, strSharePointChoiceField, objSharePointField, objChoiceDataTypeName)
+                    objChoiceValues = GetChoiceList(objOutlookFieldsName)
+                    populateFieldsToChoiceFieldSP(tCaseListSiteURL, tCaseListName, tCaseListGUID, strSharePointChoiceField, objSharePointField, objChoiceValues)
                 ElseIf CStr(objOutlookDataType) = "Note" And CStr(objOutlookFieldsName) = "HTMLBody" Then
                     If objTeamSettings.intRetainImagesInSharePoint Then
                         strSharePointChoiceField = objListFields.GetSharePointFieldName(Trim(objSharePointField))
@@ -914,15 +886,15 @@ ErrorHandler:
     ''' <summary>
     ''' Does nothing unless both a site URL and a list name are given.
     ''' </summary>
-    Public Sub LoadCommonMappingDialog(ByVal tListURL_temp As String, ByVal tListName_temp As String, ByVal tListGUID_temp As String)
+    Public Sub LoadCommonMappingDialog(ByVal strListURL As String, ByVal strListName As String, ByVal strListGUID As String)
 
         On Error GoTo ErrorHandler
-        If tListURL_temp <> "" And tListName_temp <> "" Then
-            tCaseListSiteURL = tListURL_temp
-            tCaseListName = tListName_temp
-            tCaseListGUID = tListGUID_temp
+        If strListURL <> "" And strListName <> "" Then
+            tCaseListSiteURL = strListURL
+            tCaseListName = strListName
+            tCaseListGUID = strListGUID
 
-            txtSharePointListURL.Text = fncClearEndSlash(tListURL_temp) & "/Lists/" & tListName_temp
+            txtSharePointListURL.Text = fncClearEndSlash(strListURL) & "/Lists/" & strListName
             lblWarning.Text = "Now configure fields mapping between Outlook and SharePoint"
 
             FPS.Visible = True
@@ -936,10 +908,10 @@ ErrorHandler:
             ' that shared object directly.
             ConfigureListSetting.Mappings = New cMappings
 
-            Dim strTemp As String
-            strTemp = GetKeyName(tCaseListSiteURL, tCaseListName)
-            If CommonConfiguredLists.DicList.ContainsKey(strTemp) = True Then
-                ConfigureListSetting = CommonConfiguredLists.DicList(strTemp)
+            Dim strKey As String
+            strKey = GetKeyName(tCaseListSiteURL, tCaseListName)
+            If CommonConfiguredLists.DicList.ContainsKey(strKey) = True Then
+                ConfigureListSetting = CommonConfiguredLists.DicList(strKey)
             End If
             ' Clears the old column 3 values before the new list is loaded, so no choice from a
             ' previous list remains.
@@ -978,11 +950,11 @@ ErrorHandler:
         Dim strListNameExisting As String
         Dim strListURLExisting As String
         Dim strListGUIDExisting As String
-        Dim strTemp As String
+        Dim strPreviousListPath As String
 
-        strTemp = ""
+        strPreviousListPath = ""
         If Trim(txtSharePointListURL.Text) <> "" Then
-            strTemp = Trim(txtSharePointListURL.Text)
+            strPreviousListPath = Trim(txtSharePointListURL.Text)
         End If
 
         ' TopMost is dropped so the chooser can appear above this form.
@@ -1014,7 +986,7 @@ ErrorHandler:
                 FPS.Visible = True
                 ' The grid is reloaded only when a different list is picked, compared without
                 ' regard to case. Picking the same list keeps the current edits.
-                If LCase(strTemp) <> LCase(txtSharePointListURL.Text) Then
+                If LCase(strPreviousListPath) <> LCase(txtSharePointListURL.Text) Then
                     showProgressDialog()
 
                     ' A new entry starts empty, so the entry of the list shown before is left as it
@@ -1022,10 +994,10 @@ ErrorHandler:
                     ConfigureListSetting = New cConfiguredList
                     ConfigureListSetting.Mappings = New cMappings
 
-                    Dim strTemp2 As String
-                    strTemp2 = GetKeyName(tCaseListSiteURL, tCaseListName)
-                    If CommonConfiguredLists.DicList.ContainsKey(strTemp2) = True Then
-                        ConfigureListSetting = CommonConfiguredLists.DicList(strTemp2)
+                    Dim strKey As String
+                    strKey = GetKeyName(tCaseListSiteURL, tCaseListName)
+                    If CommonConfiguredLists.DicList.ContainsKey(strKey) = True Then
+                        ConfigureListSetting = CommonConfiguredLists.DicList(strKey)
                     End If
                     ResetGrids()
 
@@ -1074,14 +1046,14 @@ ErrorHandler:
     ''' the height of 285 collapses the form to its header.
     ''' </summary>
     Private Sub cmdClearApp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClearApp.Click
-        Dim eb As MsgBoxResult
+        Dim mbrAnswer As MsgBoxResult
         On Error GoTo ErrorHandler
 
         If txtSharePointListURL.Text <> "" Then
-            eb = MsgBox("Are you sure you want to reset the SharePoint list and the mapping information?", CType(MsgBoxStyle.YesNo + MsgBoxStyle.Question, MsgBoxStyle), "Team Issue Tracker Helper")
+            mbrAnswer = MsgBox("Are you sure you want to reset the SharePoint list and the mapping information?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Team Issue Tracker Helper")
 
 
-            If eb = MsgBoxResult.Yes Then
+            If mbrAnswer = MsgBoxResult.Yes Then
                 txtSharePointListURL.Text = ""
                 tCaseListSiteURL = ""
                 tCaseListName = ""
@@ -1105,7 +1077,7 @@ ErrorHandler:
     ''' Width never goes below 660. The 500 minimum height applies only while a list is selected, so
     ''' the collapsed 285 layout stays possible without one.
     ''' </summary>
-    Private Sub fSharePointMapping_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
+    Private Sub fCommonMappings_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
         On Error Resume Next
         'trap minimum width/height
         If Me.Width < 660 Then
@@ -1146,11 +1118,7 @@ ErrorHandler:
 
 
     Private Function GetFolderTypeName() As String
-        Dim strTemp As String
-
-        strTemp = "Mail Items"
-
-        Return strTemp
+        Return "Mail Items"
 
     End Function
 
@@ -1165,26 +1133,22 @@ ErrorHandler:
 
         Call subSetupGrid()
 
-        Dim ConfigureListSetting_temp As cConfiguredList
-        ConfigureListSetting_temp = ConfigureListSetting
-        tCaseListSiteURL = ConfigureListSetting_temp.ListSiteURL
-        tCaseListName = ConfigureListSetting_temp.ListName
-        tCaseListGUID = ConfigureListSetting_temp.ListGUID
+        tCaseListSiteURL = ConfigureListSetting.ListSiteURL
+        tCaseListName = ConfigureListSetting.ListName
+        tCaseListGUID = ConfigureListSetting.ListGUID
 
-        strSiteAndListPathExistConfig = Trim(ConfigureListSetting_temp.ListSiteURL)
+        strSiteAndListPathExistConfig = Trim(ConfigureListSetting.ListSiteURL)
 
         If strSiteAndListPathExistConfig <> "" Then
             ' The display path is the site with its end slash removed, then "/Lists/", then the
             ' list name.
-            strSiteAndListPathExistConfig = fncClearEndSlash(strSiteAndListPathExistConfig) & "/Lists/" & Trim(ConfigureListSetting_temp.ListName)
+            strSiteAndListPathExistConfig = fncClearEndSlash(strSiteAndListPathExistConfig) & "/Lists/" & Trim(ConfigureListSetting.ListName)
 
         End If
 
         Call subSetupGrid()
 
         objFolder = GetDefaultOutlookFolder()
-
-        ConfigureListSetting_temp = Nothing
 
         On Error GoTo ErrorHandler
         If objFolder Is Nothing = False Then
@@ -1260,10 +1224,6 @@ ErrorHandler:
 
 
 
-            objOutlookFields = New cOutlookFields
-
-
-
             On Error GoTo ErrorHandler
             If objCurrentItem Is Nothing = False Then
                 objItemProperties = objCurrentItem.ItemProperties
@@ -1298,10 +1258,10 @@ ErrorHandler:
                                             End If
                                         Else
                                             If IsChoiceDataType(objItemProperty.Name) Then
-                                                ' Choice properties get the same 2000000 type that
+                                                ' Choice properties get the same CHOICE_TYPE that
                                                 ' AddBodyFields gives ProblemCategory, ProblemType,
                                                 ' ProblemStatus and the CL_ rows.
-                                                .FieldType = 2000000
+                                                .FieldType = CHOICE_TYPE
                                             Else
                                                 .FieldType = objItemProperty.Type
                                             End If
@@ -1493,7 +1453,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "SenderContactNumber"
-            .FieldType = 1
+            .FieldType = Outlook.OlUserPropertyType.olText
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1503,7 +1463,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "SenderCompanyName"
-            .FieldType = 1
+            .FieldType = Outlook.OlUserPropertyType.olText
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1513,7 +1473,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "ProblemCategory"
-            .FieldType = 2000000
+            .FieldType = CHOICE_TYPE
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1523,7 +1483,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "ProblemType"
-            .FieldType = 2000000
+            .FieldType = CHOICE_TYPE
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1533,7 +1493,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "ProblemStatus"
-            .FieldType = 2000000
+            .FieldType = CHOICE_TYPE
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1541,19 +1501,19 @@ ErrorHandler:
         End If
 
         objOutlookField = New cOutlookField
-        ' AssignTo gets type 3000000 when intSharePointDataTypeForTechnician is 0, and 1
+        ' AssignTo gets USER_TYPE when intSharePointDataTypeForTechnician is 0, and olText
         ' otherwise.
         If objTeamSettings.intSharePointDataTypeForTechnician = 0 Then
             With objOutlookField
                 .FieldName = "AssignTo"
-                .FieldType = 3000000
+                .FieldType = USER_TYPE
                 .SharePointField = ""
             End With
 
         Else
             With objOutlookField
                 .FieldName = "AssignTo"
-                .FieldType = 1
+                .FieldType = Outlook.OlUserPropertyType.olText
                 .SharePointField = ""
             End With
         End If
@@ -1565,14 +1525,14 @@ ErrorHandler:
         If objTeamSettings.intSharePointDataTypeForCaller = 0 Then
             With objOutlookField
                 .FieldName = "SenderName"
-                .FieldType = 3000000
+                .FieldType = USER_TYPE
                 .SharePointField = ""
             End With
 
         Else
             With objOutlookField
                 .FieldName = "SenderName"
-                .FieldType = 1
+                .FieldType = Outlook.OlUserPropertyType.olText
                 .SharePointField = ""
             End With
         End If
@@ -1586,7 +1546,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "DueDate"
-            .FieldType = 5
+            .FieldType = Outlook.OlUserPropertyType.olDateTime
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1596,7 +1556,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "Resolved"
-            .FieldType = 6
+            .FieldType = Outlook.OlUserPropertyType.olYesNo
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1606,7 +1566,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "ResolvedDate"
-            .FieldType = 5
+            .FieldType = Outlook.OlUserPropertyType.olDateTime
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1620,7 +1580,7 @@ ErrorHandler:
                 ' The CL_ prefix is what IsCustomListFields uses to colour these rows as custom
                 ' fields.
                 .FieldName = "CL_" & objListSetting.ListName
-                .FieldType = 2000000
+                .FieldType = CHOICE_TYPE
                 .SharePointField = ""
             End With
             If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1632,7 +1592,7 @@ ErrorHandler:
         objOutlookField = New cOutlookField
         With objOutlookField
             .FieldName = "Body"
-            .FieldType = 1000000
+            .FieldType = NOTE_TYPE
             .SharePointField = ""
         End With
         If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
@@ -1646,7 +1606,7 @@ ErrorHandler:
             objOutlookField = New cOutlookField
             With objOutlookField
                 .FieldName = "HTMLBody"
-                .FieldType = 1000000
+                .FieldType = NOTE_TYPE
                 .SharePointField = ""
             End With
             If objOutlookFields.dicList.ContainsKey(objOutlookField.FieldName) = False Then
