@@ -624,7 +624,7 @@ ErrorHandler:
                 dtSettingsListCreatedDate = GetListCreationDate(objList)
 
             End If
-            ' blnError True means the defaults get seeded. It is set after a new list, its fields
+            ' blnItemCreated True means the defaults get seeded. It is set after a new list, its fields
             ' and the item are all created, and also after a missing item is added. Either way
             ' InitializeSettingsListData runs before SaveInitialSettings, so the first save writes
             ' those values.
